@@ -1,0 +1,3 @@
+Public Class CreateActivationResult
+    Public CustomerCode, CustomerName, ActivationCode As String
+End Class

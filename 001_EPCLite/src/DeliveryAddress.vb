@@ -1,0 +1,3 @@
+Public Class DeliveryAddress
+    Inherits LookupObject
+End Class

@@ -1,0 +1,26 @@
+Module MyExtensions
+    ''' <summary>
+    ''' Replaces [Column] with its column index, then formats with the row values. For example,
+    ''' "{[Id]}-{[Name]}" becomes "{0}-{1}".
+    ''' </summary>
+    Public Function FormatDataRow(ByVal aString As String, ByVal row As DataRow) As String
+        Dim _sx As String = aString
+        For i As Integer = 0 To row.Table.Columns.Count - 1
+            _sx = _sx.Replace("[" + row.Table.Columns(i).ColumnName + "]", i.ToString)
+        Next
+        Return String.Format(_sx, row.ItemArray)
+    End Function
+
+    ''' <summary>
+    ''' Compares after invariant lowercasing.
+    ''' </summary>
+    Public Function IsAnyOf(ByVal aString As String, ByVal values As String()) As Boolean
+        For Each v As String In values
+            If v.ToLowerInvariant = aString.ToLowerInvariant Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+End Module
