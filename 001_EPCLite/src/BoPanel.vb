@@ -95,7 +95,7 @@ Public Class BoPanel
         End If
 
     End Sub
-    Public Sub SetInitParam(param As String)
+    Public Sub SetInitParam(param As String) Implements IAdminPanel.SetInitParam
         _boName = param
         _inf = BoViewInfo.GetItem(_boName)
     End Sub

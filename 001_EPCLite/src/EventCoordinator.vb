@@ -2,6 +2,7 @@ Imports DevExpress.Utils
 Imports DevExpress.XtraGrid
 
 Public Class EventCoordinator
+    Public Shared Property ParentForm As Form
 
     Private Shared _grids As New List(Of GridControl)
 

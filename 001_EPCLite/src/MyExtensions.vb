@@ -3,6 +3,7 @@ Module MyExtensions
     ''' Replaces [Column] with its column index, then formats with the row values. For example,
     ''' "{[Id]}-{[Name]}" becomes "{0}-{1}".
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function FormatDataRow(ByVal aString As String, ByVal row As DataRow) As String
         Dim _sx As String = aString
         For i As Integer = 0 To row.Table.Columns.Count - 1
@@ -14,7 +15,8 @@ Module MyExtensions
     ''' <summary>
     ''' Compares after invariant lowercasing.
     ''' </summary>
-    Public Function IsAnyOf(ByVal aString As String, ByVal values As String()) As Boolean
+    <Runtime.CompilerServices.Extension()>
+    Public Function IsAnyOf(ByVal aString As String, ByVal ParamArray values As String()) As Boolean
         For Each v As String In values
             If v.ToLowerInvariant = aString.ToLowerInvariant Then
                 Return True

@@ -266,13 +266,13 @@ Public Class PicsControllerOld
     Public Shared Function ImageToBytes(img As Image) As Byte()
         Dim retJpg() As Byte
         Using ms As New IO.MemoryStream()
-            img.Save(ms, Imaging.ImageFormat.Jpeg)
+            img.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
             retJpg = ms.ToArray()
         End Using
 
         Dim retPng() As Byte
         Using ms As New IO.MemoryStream()
-            img.Save(ms, Imaging.ImageFormat.Png)
+            img.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
             retPng = ms.ToArray()
         End Using
 

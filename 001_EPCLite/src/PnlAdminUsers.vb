@@ -20,7 +20,7 @@ Public Class pnlAdminUsers
     End Sub
 
     Public Sub RefreshData() Implements IBarPanel.RefreshData
-        CtlGenericGrid1.PopulateAsync("admin_GetUsers")
+        CtlGenericGrid1.PopulateAsync("admin_GetUsers", New Object() {})
     End Sub
 
     Public Sub SetActive(isActive As Boolean) Implements IBarPanel.SetActive

@@ -6,7 +6,7 @@ Public Class RealtimeInfoController2
     Public Shared Sub ShowRealtimeInfoAsync(ByVal dt As DataTable, ByVal HtmlDescriptionKey As String)
         If dt Is Nothing Then Exit Sub
 
-        Dim showRtInfo = Root.Settings.GetSetting(Of Boolean)("ShowRealtimeStock", False)
+        Dim showRtInfo = Root.Settings.GetSetting(Of Boolean)({"ShowRealtimeStock"}, False)
         If Not showRtInfo Then Exit Sub
 
         Dim w As New System.ComponentModel.BackgroundWorker

@@ -30,7 +30,7 @@ Public Class ServiceWrapper2
 
         Dim req As New DataRequest
         req.Storage = storage
-        req.MethodType = DataMethodType.Stored
+        req.MethodType = DataMethodType.DataSet
         req.Method = commandName
         ' These are added before the caller's arguments, and arguments with the same key are
         ' skipped, so callers cannot replace them. Arguments that are Nothing are not sent.

@@ -85,7 +85,7 @@ Public Class BoViewInfo
     Public Function GetList() As DataTable
 
         Dim commandName As String = "bo_" & Me.ObjectName & "_GetList"
-        Dim dt As DataTable = Root.DataService.GetData(Me.Storage, commandName).Tables(0)
+        Dim dt As DataTable = Root.DataService.GetData(Me.Storage, commandName, New Object() {}).Tables(0)
 
         ' Auto-increment is turned off so new grid rows get -1 instead of a local counter. The
         ' real value comes back from the _Set command in SetRow.

@@ -52,7 +52,7 @@ Public Class pnlAdminCustomSpecialPrice
     End Sub
 
     Public Sub RefreshData() Implements IBaseForm.RefreshData
-        CtlGenericGrid1.Populate(selectCommandName)
+        CtlGenericGrid1.Populate(selectCommandName, New Object() {})
         SetupEditableColumns()
     End Sub
 

@@ -17,7 +17,7 @@ Public Class pnlAdminCustomerStats
     End Sub
 
     Public Sub RefreshData() Implements IAdminPanel.RefreshData
-        CtlGenericGrid1.PopulateAsync("admin_GetCustomerStats")
+        CtlGenericGrid1.PopulateAsync("admin_GetCustomerStats", New Object() {})
 
     End Sub
 

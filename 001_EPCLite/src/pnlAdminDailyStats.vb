@@ -28,7 +28,7 @@ Public Class pnlAdminDailyStats
     End Sub
 
     Public Sub RefreshData() Implements IBaseForm.RefreshData
-        CtlGenericGrid1.PopulateAsync("admin_GetDailyStats")
+        CtlGenericGrid1.PopulateAsync("admin_GetDailyStats", New Object() {})
     End Sub
 
     Public Sub SetActive(ByVal isActive As Boolean) Implements IBaseForm.SetActive

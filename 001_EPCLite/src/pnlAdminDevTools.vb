@@ -15,12 +15,12 @@ Public Class pnlAdminDevTools
         Root.Translator.TranslateControl(Me)
         ' This raises EditValueChanged before the list is filled, so the skin from GetSkin is
         ' applied as the panel opens.
-        cboSkin.EditValue = GetSkin()
+        cboSkin.EditValue = Root.Settings.GetSetting("Skin")
         For Each s As DevExpress.Skins.SkinContainer In DevExpress.Skins.SkinManager.Default.Skins
             cboSkin.Properties.Items.Add(s.SkinName)
         Next
 
-        btnClearCache.Visible = Root.DataService.IsInAnyRole("Dev", "Admin")
+        btnClearCache.Visible = Root.DataService.IsInAnyRole({"Dev", "Admin"})
     End Sub
 
     Private Sub cboSkin_EditValueChanged(sender As Object, e As EventArgs) Handles cboSkin.EditValueChanged

@@ -31,7 +31,7 @@ Public Class pnlAdminServerItemList
     Private Sub FillItems()
         Dim dt As DataTable
 
-        dt = Root.DataService.GetData("remote", "admin_ServerItemList_GetRows").Tables(0)
+        dt = Root.DataService.GetData("remote", "admin_ServerItemList_GetRows", New Object() {}).Tables(0)
 
         Dim sb As New StringBuilder
         For Each dr As DataRow In dt.Rows
@@ -60,7 +60,7 @@ Public Class pnlAdminServerItemList
         Try
             Root.DataService.GetData("remote",
                                      "admin_ServerItemList_Set",
-                                     sText)
+                                     New Object() {sText})
             ' Reload so the box shows what the server stored; on failure the typed text stays for
             ' correction.
             FillItems()

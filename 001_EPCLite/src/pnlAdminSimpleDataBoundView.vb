@@ -28,7 +28,7 @@ Public Class pnlAdminSimpleDataBoundView
     End Sub
 
     Public Sub RefreshData() Implements IAdminPanel.RefreshData
-        Me.CtlGenericGrid1.PopulateAsync(_cmdName)
+        Me.CtlGenericGrid1.PopulateAsync(_cmdName, New Object() {})
     End Sub
 
     Public Sub SetActive(isActive As Boolean) Implements IAdminPanel.SetActive

@@ -92,12 +92,12 @@ Public Class pnlAppSearch
         Return args
     End Function
 
-    Public Sub InvalidateData()
+    Public Sub InvalidateData() Implements IMainPanel.InvalidateData
         ' Forces the next tick to refetch the grid even if the selection is unchanged.
         lastGridArg = ""
     End Sub
 
-    Public Sub CheckHighContrastMode()
+    Public Sub CheckHighContrastMode() Implements IMainPanel.CheckHighContrastMode
         Utility.SetupHighContrast(Me)
         Dim fnt = Utility.NormalFont
         If Root.HighContrastMode Then fnt = Utility.HighContrastFont

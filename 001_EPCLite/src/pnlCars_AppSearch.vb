@@ -11,6 +11,7 @@ Public Class pnlCars_AppSearch
 #Region "Construction"
     Public Sub New()
         InitializeComponent()
+        AddHandler splitterMain.Panel1.SizeChanged, AddressOf SplitContainerControl1_Panel1_SizeChanged
     End Sub
 #End Region
 
@@ -358,7 +359,7 @@ Public Class pnlCars_AppSearch
 
 #Region "Grid"
 
-    Private Sub SplitContainerControl1_Panel1_SizeChanged(sender As Object, e As EventArgs) Handles splitterMain.Panel1.SizeChanged
+    Private Sub SplitContainerControl1_Panel1_SizeChanged(sender As Object, e As EventArgs)
         ' The two trees sit side by side when the left panel is wider than 400 pixels, and one
         ' above the other otherwise.
         splitterTvw.Horizontal = splitterMain.Panel1.Width > 400

@@ -21,7 +21,7 @@ Public Class pnlCustomerBalanceSheet
 	Private _htmlFormat As String = ""
 	Private DocHeader As New Dictionary(Of String, Object)(StringComparer.InvariantCultureIgnoreCase)
 
-	Public Sub CheckHighContrastMode()
+	Public Sub CheckHighContrastMode() Implements IMainPanel.CheckHighContrastMode
 	End Sub
 
 	Public ReadOnly Property Control As System.Windows.Forms.UserControl Implements IMainPanel.Control
@@ -45,8 +45,8 @@ Public Class pnlCustomerBalanceSheet
 		' The designer row stays hidden unless the "Dev" flag is set, and the button inside it
 		' also needs "Devdd" to be shown.
 		itmReportDesigner.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
-		If Root.DataService.Item("Dev") Then
-			btnReportDesigner.Visible = Root.DataService.Item("Devdd")
+		If Root.DataService.IsInRole("Dev") Then
+			btnReportDesigner.Visible = Root.DataService.IsInRole("Devdd")
 			itmReportDesigner.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
 		End If
 
@@ -142,7 +142,7 @@ Public Class pnlCustomerBalanceSheet
 		End If
 	End Sub
 
-	Public Sub Translate() Implements IMainPanel.Translate
+	Public Sub Translate()
 		Root.Translator.TranslateControl(Me)
 		Root.Translator.TranslateGridControl(gvwMaster)
 		Root.Translator.TranslateGridControl(gvwDetail)
@@ -173,7 +173,7 @@ Public Class pnlCustomerBalanceSheet
 
 		' The values go to the procedure by position in this order; the dictionary keys are not
 		' sent.
-		Dim ds As DataSet = Root.DataService.GetData("remote", qry, args.Item("CustomerCode"), args.Item("DateFrom"), args.Item("DateTo"))
+		Dim ds As DataSet = Root.DataService.GetData("remote", qry, New Object() {args.Item("CustomerCode"), args.Item("DateFrom"), args.Item("DateTo")})
 		grdMaster.DataSource = ds.Tables(0)
 		gvwMaster.BestFitColumns()
 		' Returns to the list, because an open document belongs to the data that was just
@@ -213,7 +213,7 @@ Public Class pnlCustomerBalanceSheet
 		End Try
 
 		FooterWebBrowser.DocumentText = documentText
-		FooterWebBrowser.IsWebBrowserContextMenuEnabled = Root.DataService.IsInAnyRole("Dev", "Admin")
+		FooterWebBrowser.IsWebBrowserContextMenuEnabled = Root.DataService.IsInAnyRole({"Dev", "Admin"})
 	End Sub
 
 	Private Sub FillDetail()

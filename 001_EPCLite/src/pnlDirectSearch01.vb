@@ -40,13 +40,13 @@ Public Class pnlDirectSearch01
         End If
         MyBase.OnHandleDestroyed(e)
     End Sub
-    Public Sub CheckHighContrastMode()
+    Public Sub CheckHighContrastMode() Implements IMainPanel.CheckHighContrastMode
         Utility.SetupHighContrast(Me)
     End Sub
     ''' <summary>
     ''' Clearing lastFilter makes the next tick reload the grid for the current selection.
     ''' </summary>
-    Public Sub InvalidateData()
+    Public Sub InvalidateData() Implements IMainPanel.InvalidateData
         Me.lastFilter = ""
     End Sub
     Public Sub DoSearch(ByVal pattern As String)

@@ -22,7 +22,7 @@ Public Class pnlItemDataTable
         Try
             ' The command name is built from the entity, e.g. EntityName "Cross" gives
             ' "bo_Cross_GetList".
-            Dim tbl = Root.DataService.GetData(_inf.Storage, $"bo_{_inf.EntityName}_GetList", ItemCode).Tables(0)
+            Dim tbl = Root.DataService.GetData(_inf.Storage, $"bo_{_inf.EntityName}_GetList", New Object() {ItemCode}).Tables(0)
             GridControl1.DataSource = tbl
             Root.Translator.TranslateGridControl(GridView1)
             If Not gridHasSetup Then

@@ -118,7 +118,7 @@ Public Class pnlItemListTree : Implements IMainPanel
             gvw.BestFitColumns()
             HideWaitForm()
             Root.Translator.TranslateGridControl(gvw)
-            ShowRealtimeInfoAsync(dt, _listName & "_HtmlDescription")
+            RealtimeInfoController2.ShowRealtimeInfoAsync(dt, _listName & "_HtmlDescription")
             PicsController.FillGridImages(gvw)
         End If
     End Sub

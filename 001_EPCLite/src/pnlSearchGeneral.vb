@@ -40,7 +40,7 @@ Public Class pnlSearchGeneral
     ''' Forces refresh
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub InvalidateData()
+    Public Sub InvalidateData() Implements IMainPanel.InvalidateData
         lastGridArgs = ""
     End Sub
 
@@ -48,7 +48,7 @@ Public Class pnlSearchGeneral
     ''' Checks current highcontrast mode and adjusts font sizes if necessary
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub CheckHighContrastMode()
+    Public Sub CheckHighContrastMode() Implements IMainPanel.CheckHighContrastMode
         ' Resets captions and drop-down lists to the high-contrast or normal font.
         Utility.SetupHighContrast(Me)
         Dim ControlFont As Font = Utility.NormalFont

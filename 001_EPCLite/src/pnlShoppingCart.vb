@@ -20,13 +20,13 @@ Public Class pnlShoppingCart
     End Sub
 
     Public Sub InitControls() Implements IMainPanel.InitControls
-        Translator.TranslateBarManager(BarManager1)
+        Root.Translator.TranslateBarManager(BarManager1)
         PicsController.RegisterGrid(gvw)
 
         Utility.SetUpItemGrid(gvw, "ShoppingCart")
         gvw.OptionsSelection.MultiSelectMode = GridMultiSelectMode.RowSelect
         gvw.OptionsSelection.MultiSelect = True
-        Translator.TranslateGridControl(gvw)
+        Root.Translator.TranslateGridControl(gvw)
 
         'ptanel Summary
         gvw.OptionsView.ShowFooter = True
@@ -35,7 +35,7 @@ Public Class pnlShoppingCart
         With gvw.Columns.ColumnByFieldName("LineValue")
             .SummaryItem.FieldName = "LineValue"
             .SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Sum
-            .SummaryItem.DisplayFormat = Translator.GetString("ShoppingCartTotalValueFormat")
+            .SummaryItem.DisplayFormat = Root.Translator.GetString("ShoppingCartTotalValueFormat")
             .Fixed = DevExpress.XtraGrid.Columns.FixedStyle.Right
         End With
 
@@ -72,12 +72,12 @@ Public Class pnlShoppingCart
     Private Sub FillGrid()
         Utility.ShowWaitForm(String.Empty)
 
-        Dim dt = DataService.ShoppingCart_GetItems()
+        Dim dt = Root.DataService.ShoppingCart_GetItems()
 
         Utility.FormatHtmlDescription(dt, "ShoppingCart_HtmlDescription")
         grd.DataSource = dt
 
-        Translator.TranslateGridControl(gvw)
+        Root.Translator.TranslateGridControl(gvw)
         Utility.SetupDynamicColumns(gvw)
         gvw.BestFitColumns()
 
@@ -98,7 +98,7 @@ Public Class pnlShoppingCart
             Try
                 ' A result of -1 or less, or an exception, leaves ok False and the grid is not
                 ' reloaded.
-                ok = DataService.ShoppingCart_SetItem(itemCode, newQty) > -1
+                ok = Root.DataService.ShoppingCart_SetItem(itemCode, newQty) > -1
             Catch ex As Exception
 
             End Try
@@ -118,7 +118,7 @@ Public Class pnlShoppingCart
             Try
                 ' A quantity of 0 removes the item. Codes are collected first and the grid is
                 ' reloaded once at the end.
-                DataService.ShoppingCart_SetItem(item, 0)
+                Root.DataService.ShoppingCart_SetItem(item, 0)
             Catch ex As Exception
 
             End Try
@@ -130,7 +130,7 @@ Public Class pnlShoppingCart
         ' RowCount is tested as a Boolean, so zero rows means there is nothing to clear.
         If grd.DataSource IsNot Nothing AndAlso gvw.RowCount Then
             Try
-                DataService.ShoppingCart_Clear()
+                Root.DataService.ShoppingCart_Clear()
             Catch ex As Exception
             End Try
             FillGrid()
@@ -169,7 +169,7 @@ Public Class pnlShoppingCart
             ' order.
             Dim OrderId As Integer = -1
             Try
-                OrderId = DataService.SendBasketAsOrder(Comments)
+                OrderId = Root.DataService.SendBasketAsOrder(Comments)
             Catch ex As Exception
                 ShowError(ex.Message)
             End Try
@@ -178,8 +178,8 @@ Public Class pnlShoppingCart
                 FillGrid()
 
                 ' Only the exact value "GoToOrderHistory" switches panels after sending.
-                If Settings.GetSetting("ShoppingCart_SendOrderBehaviour") = "GoToOrderHistory" Then
-                    MainForm.GoToPanel("OrderHistory")
+                If Root.Settings.GetSetting("ShoppingCart_SendOrderBehaviour") = "GoToOrderHistory" Then
+                    Root.MainForm.GoToPanel("OrderHistory")
                 End If
             End If
         End If
@@ -190,7 +190,7 @@ Public Class pnlShoppingCart
     Private Sub ValidateOrderAsync()
 
         ' Validation is off unless the setting is present and true.
-        If Settings.GetSetting("ShoppingCart_UseOrderValidation", False) = False Then Exit Sub
+        If Root.Settings.GetSetting("ShoppingCart_UseOrderValidation", False) = False Then Exit Sub
 
         ' When validation is on, this replaces the RowSelect mode set in InitControls. It runs
         ' again on every FillGrid.
@@ -240,7 +240,7 @@ Public Class pnlShoppingCart
         If dt_data IsNot Nothing Then
             ' Stock data is merged into the table bound at completion time, and then the colour
             ' rules are rebuilt.
-            DataService.MergeItemRealtimeInfos(dt_data, dt_messages)
+            Root.DataService.MergeItemRealtimeInfos(dt_data, dt_messages)
             CheckFormatConditions()
 
             gvw.BestFitColumns()
@@ -260,12 +260,12 @@ Public Class pnlShoppingCart
         Dim fieldName = col.FieldName
         If String.IsNullOrEmpty(fieldName) Then Return
 
-        Dim stylesFormat = Settings.GetList("StyleFormats")
+        Dim stylesFormat = Root.Settings.GetList("StyleFormats")
         For Each StyleFormat In stylesFormat
             ' For example, field "Qty" and style "Warning" read
             ' "ShoppingCart_Qty_WarningExpression". The row flag adds "_ApplyToRow" to that key.
             Dim ConfigName = "ShoppingCart_" & fieldName & "_" & StyleFormat & "Expression"
-            Dim Expr = Settings.GetSetting(ConfigName, "")
+            Dim Expr = Root.Settings.GetSetting(ConfigName, "")
             ' An empty expression means no rule for this field and style.
             If Expr <> "" Then
                 Dim cnd As New DevExpress.XtraGrid.StyleFormatCondition
@@ -274,7 +274,7 @@ Public Class pnlShoppingCart
                 cnd.Condition = DevExpress.XtraGrid.FormatConditionEnum.Expression
                 cnd.Expression = Expr
                 SetAppearence(cnd.Appearance, StyleFormat)
-                cnd.ApplyToRow = Settings.GetSetting(ConfigName & "_ApplyToRow", False)
+                cnd.ApplyToRow = Root.Settings.GetSetting(ConfigName & "_ApplyToRow", False)
 
                 gvw.FormatConditions.Add(cnd)
             End If
@@ -282,8 +282,8 @@ Public Class pnlShoppingCart
 
     End Sub
     Private Sub SetAppearence(appObject As DevExpress.Utils.AppearanceObjectEx, StyleFormat As String)
-        Dim backColor = Settings.GetSetting("StyleFormat_" & StyleFormat & "_BackColor", "")
-        Dim foreColor = Settings.GetSetting("StyleFormat_" & StyleFormat & "_ForeColor", "")
+        Dim backColor = Root.Settings.GetSetting("StyleFormat_" & StyleFormat & "_BackColor", "")
+        Dim foreColor = Root.Settings.GetSetting("StyleFormat_" & StyleFormat & "_ForeColor", "")
 
         ' Each colour is applied only when configured, so an empty setting keeps the grid default.
         If backColor <> "" Then

@@ -72,10 +72,10 @@ Public Class pnlWebOrderHistory
         lblUntil.Text = Root.Translator.GetString("lblUntil.Text")
         txtCustomerFilter.Properties.NullText = Root.Translator.GetString("txtCustomerFilter.NullText")
     End Sub
-    Public Sub ExecuteCommand(commandName As String, arg As String)
+    Public Sub ExecuteCommand(commandName As String, arg As String) Implements IMainPanel.ExecuteCommand
 
     End Sub
-    Public Sub SetInitializationArgs(args As String)
+    Public Sub SetInitializationArgs(args As String) Implements IMainPanel.SetInitializationArgs
 
     End Sub
 
@@ -188,7 +188,7 @@ Public Class pnlWebOrderHistory
 
     Private Sub gvwMaster_RowClick(sender As Object, e As RowClickEventArgs) Handles gvwMaster.RowClick
         ' Only the Dev, Admin and Internal roles get the status menu, and only on a right click.
-        If Root.DataService.IsInAnyRole("Dev", "Admin", "Internal") AndAlso e.Button = Windows.Forms.MouseButtons.Right Then
+        If Root.DataService.IsInAnyRole({"Dev", "Admin", "Internal"}) AndAlso e.Button = Windows.Forms.MouseButtons.Right Then
             If Not gvwMaster.IsDataRow(e.RowHandle) Then Exit Sub
 
             Dim dr As DataRow = gvwMaster.GetDataRow(e.RowHandle)

@@ -1,0 +1,20 @@
+''' <summary>
+''' Base of the settings dialogs: OK and Cancel buttons at the bottom right that close the dialog
+''' with DialogResult OK or Cancel.
+''' </summary>
+Public Class frmBaseDialogue
+
+    ''' <summary>
+    ''' Gives the dialog its fixed frame, the application icon and the OK/Cancel keys.
+    ''' </summary>
+    Protected Sub SetupForm()
+        Icon = Utility.GetAppIcon()
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        StartPosition = FormStartPosition.CenterParent
+        MinimizeBox = False
+        MaximizeBox = False
+        ShowInTaskbar = False
+        AcceptButton = btnOK
+        CancelButton = btnCancel
+    End Sub
+End Class
