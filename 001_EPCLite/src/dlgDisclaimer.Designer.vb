@@ -34,7 +34,7 @@ Partial Class dlgDisclaimer
         Me.txtDisclaimer.Name = "txtDisclaimer"
         Me.txtDisclaimer.Properties.ReadOnly = True
         Me.txtDisclaimer.Size = New System.Drawing.Size(520, 300)
-        Me.txtDisclaimer.TabIndex = 0
+        Me.txtDisclaimer.TabIndex = 2
         '
         'btnAccept
         '
@@ -42,7 +42,7 @@ Partial Class dlgDisclaimer
         Me.btnAccept.Location = New System.Drawing.Point(346, 322)
         Me.btnAccept.Name = "btnAccept"
         Me.btnAccept.Size = New System.Drawing.Size(90, 23)
-        Me.btnAccept.TabIndex = 1
+        Me.btnAccept.TabIndex = 0
         Me.btnAccept.Text = "Accept"
         '
         'btnDecline
@@ -51,7 +51,7 @@ Partial Class dlgDisclaimer
         Me.btnDecline.Location = New System.Drawing.Point(442, 322)
         Me.btnDecline.Name = "btnDecline"
         Me.btnDecline.Size = New System.Drawing.Size(90, 23)
-        Me.btnDecline.TabIndex = 2
+        Me.btnDecline.TabIndex = 1
         Me.btnDecline.Text = "Decline"
         '
         'dlgDisclaimer

@@ -3,7 +3,6 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
-using System.Drawing.Printing;
 using System.Windows.Forms;
 using DevExpress.Utils;
 using DevExpress.XtraGrid.Views.Base;
@@ -110,8 +109,12 @@ namespace DevExpress.XtraGrid
 
         public void ShowRibbonPrintPreview() => View?.ShowRibbonPrintPreview();
 
-        /// <summary>The visible rows laid out on pages (for the print preview and printing links).</summary>
-        internal PrintDocument CreatePrintDocument(string header) => View?.CreatePrintDocument(header) ?? new PrintDocument();
+        /// <summary>Draws a printed page of the shown rows from visual row next on (for printing links); true while rows are left.</summary>
+        internal bool DrawPrintPage(Graphics g, Rectangle margins, ref int next, string header)
+        {
+            if (View != null) return View.DrawPage(g, margins, ref next, header);
+            return false;
+        }
 
         public void BeginInit() { }
         public void EndInit() { View?.SyncColumns(); }
@@ -148,6 +151,7 @@ namespace DevExpress.XtraGrid
         {
             base.OnHandleCreated(e);
             View?.EnsureRows();
+            View?.SyncDgvCurrent();
         }
 
         protected override bool ProcessDialogKey(Keys keyData)

@@ -137,7 +137,7 @@ namespace DevExpress.XtraGrid.Columns
 
         public GridColumn() { SummaryItem.Column = this; }
 
-        [Browsable(false)] public GridView View { get; internal set; }
+        internal GridView View { get; set; }
         public string Name { get; set; } = "";
         public string FieldName { get => fieldName; set { fieldName = value ?? ""; Changed(true); } }
         public string Caption { get => caption; set { caption = value ?? ""; Changed(false); } }

@@ -187,7 +187,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             dirty = false;
             int prev = focused, h = GridControl.InvalidRowHandle;
             var keep = RowAt(focused);
-            var keepRow = focused == GridControl.NewItemRowHandle && pendingFocusRow != null ? pendingFocusRow : keep?.Row;
+            var added = focused == GridControl.NewItemRowHandle && newRow == null ? pendingFocusRow : null;
+            var keepRow = added ?? keep?.Row;
             pendingFocusRow = null;
             try
             {
@@ -213,7 +214,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 BuildVisual();
                 UpdateRowCount();
                 Dgv?.Invalidate();
-                if (focused == GridControl.NewItemRowHandle && (newRow != null || ShowsNewItemRow)) h = focused;
+                if (added == null && focused == GridControl.NewItemRowHandle && (newRow != null || ShowsNewItemRow)) h = focused;
                 else if (keepRow != null) h = rows.FindIndex(r => r.Row == keepRow);
                 if (h == GridControl.InvalidRowHandle || h < 0 && h != GridControl.NewItemRowHandle)
                     h = rows.Count == 0 ? GridControl.InvalidRowHandle : prev >= 0 ? Math.Min(prev, rows.Count - 1) : 0;
@@ -523,12 +524,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev));
         }
 
-        void SyncDgvCurrent()
+        internal void SyncDgvCurrent()
         {
             var g = Dgv;
             if (g == null || DeferIfBusy()) return;
             int vis = VisualOf(focused);
-            var col = focusedColumn?.GridCol ?? g.Columns.GetFirstColumn(DataGridViewElementStates.Visible);
+            var col = FocusedColumn?.GridCol;
             suppressFocus++;
             try
             {

@@ -48,7 +48,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.ColumnHeaderMouseClick += OnHeaderClick;
             g.ColumnWidthChanged += (s, e) =>
             {
-                if (!syncing && e.Column.Tag is GridColumn c) c.SetWidth(e.Column.Width);
+                if (!syncing && e.Column.AutoSizeMode != DataGridViewAutoSizeColumnMode.Fill && e.Column.Tag is GridColumn c) c.SetWidth(e.Column.Width);
                 CloseEditor(true);
                 GridControl.Footer.Invalidate();
             };

@@ -97,9 +97,16 @@ namespace DevExpress.XtraGrid.Views.Grid
             return cache;
         }
 
-        static TextFormatFlags Flags(DataGridViewContentAlignment a, bool wrap) =>
-            (a == DataGridViewContentAlignment.MiddleRight ? TextFormatFlags.Right : a == DataGridViewContentAlignment.MiddleCenter ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left)
-            | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix | (wrap ? TextFormatFlags.WordBreak : TextFormatFlags.SingleLine);
+        /// <summary>Text in r, vertically centred, cut with an ellipsis when it does not fit.</summary>
+        static void DrawText(Graphics g, string text, Font font, Rectangle r, Color color, DataGridViewContentAlignment a, bool wrap)
+        {
+            using (var f = new StringFormat { LineAlignment = StringAlignment.Center, Trimming = StringTrimming.EllipsisCharacter, FormatFlags = wrap ? 0 : StringFormatFlags.NoWrap })
+            using (var brush = new SolidBrush(color))
+            {
+                f.Alignment = a == DataGridViewContentAlignment.MiddleRight ? StringAlignment.Far : a == DataGridViewContentAlignment.MiddleCenter ? StringAlignment.Center : StringAlignment.Near;
+                g.DrawString(text ?? "", font, brush, r, f);
+            }
+        }
 
         void OnCellPainting(object sender, DataGridViewCellPaintingEventArgs e)
         {
@@ -123,10 +130,9 @@ namespace DevExpress.XtraGrid.Views.Grid
             }
             var kind = KindOf(col);
             var buttons = ButtonRects(col, e.CellBounds);
-            if (kind == CellKind.Text && buttons.Count == 0 && !merged) return;
             var selected = (e.State & DataGridViewElementStates.Selected) != 0;
             e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border | DataGridViewPaintParts.SelectionBackground | DataGridViewPaintParts.Focus);
-            var r = Rectangle.Inflate(e.CellBounds, -2, -1);
+            var r = Rectangle.Inflate(e.CellBounds, -3, -1);
             foreach (var b in buttons) DrawButton(gr, b.Key, b.Value, e.CellStyle.Font);
             if (buttons.Count > 0) r.Width = buttons.Min(b => b.Value.Left) - r.Left;
             if (!merged)
@@ -144,7 +150,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                     default:
                         var font = kind == CellKind.Link ? Derived(ref linkFont, e.CellStyle.Font, FontStyle.Underline) : e.CellStyle.Font;
                         var color = kind == CellKind.Link ? Color.Blue : selected ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor;
-                        TextRenderer.DrawText(gr, e.FormattedValue as string ?? "", font, r, color, Flags(e.CellStyle.Alignment, e.CellStyle.WrapMode == DataGridViewTriState.True));
+                        DrawText(gr, e.FormattedValue as string, font, r, color, e.CellStyle.Alignment, e.CellStyle.WrapMode == DataGridViewTriState.True);
                         break;
                 }
             e.Handled = true;
@@ -170,7 +176,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (string.IsNullOrEmpty(info.DisplayText)) return;
             e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border);
             var align = Align(info.Appearance.TextOptions.HAlignment, DataGridViewContentAlignment.MiddleCenter);
-            TextRenderer.DrawText(e.Graphics, info.DisplayText, info.Appearance.GetFont(Dgv.Font), Rectangle.Inflate(e.CellBounds, -3, 0), e.CellStyle.ForeColor, Flags(align, false));
+            DrawText(e.Graphics, info.DisplayText, info.Appearance.GetFont(Dgv.Font), Rectangle.Inflate(e.CellBounds, -3, 0), e.CellStyle.ForeColor, align, false);
             e.Handled = true;
         }
 
@@ -182,8 +188,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             var text = GroupText(h, out var level);
             int x = (g.RowHeadersVisible ? g.RowHeadersWidth : 0) + 4 + level * 16;
             var font = Appearance.GroupRow.IsFontSet ? Appearance.GroupRow.GetFont(g.Font) : Derived(ref boldFont, g.Font, FontStyle.Bold);
-            TextRenderer.DrawText(e.Graphics, text, font, new Rectangle(x, e.RowBounds.Top, Math.Max(0, e.RowBounds.Right - x), e.RowBounds.Height),
-                g.DefaultCellStyle.ForeColor, Flags(DataGridViewContentAlignment.MiddleLeft, false));
+            DrawText(e.Graphics, text, font, new Rectangle(x, e.RowBounds.Top, Math.Max(0, e.RowBounds.Right - x), e.RowBounds.Height),
+                g.DefaultCellStyle.ForeColor, DataGridViewContentAlignment.MiddleLeft, false);
         }
 
         /// <summary>Where a button column's buttons are drawn in a cell (the in-place editor puts them at the same places).</summary>
@@ -214,7 +220,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             r.Inflate(-1, -1);
             ButtonRenderer.DrawButton(gr, r, PushButtonState.Normal);
             if (b.Image != null) DrawImage(gr, b.Image, r, PictureSizeMode.Squeeze);
-            else TextRenderer.DrawText(gr, Glyph(b), font, r, SystemColors.ControlText, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine);
+            else DrawText(gr, Glyph(b), font, r, SystemColors.ControlText, DataGridViewContentAlignment.MiddleCenter, false);
         }
 
         static string Glyph(EditorButton b)
@@ -322,8 +328,8 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (c.GridCol == null || c.SummaryItem.SummaryType == Data.SummaryItemType.None) continue;
                 var r = g.GetColumnDisplayRectangle(c.GridCol.Index, false);
                 if (r.Width <= 0) continue;
-                TextRenderer.DrawText(gr, SummaryText(c), g.Font, new Rectangle(r.X + 2, bounds.Top, r.Width - 4, bounds.Height), SystemColors.ControlText,
-                    Flags(DataGridViewContentAlignment.MiddleRight, false));
+                DrawText(gr, SummaryText(c), g.Font, new Rectangle(r.X + 2, bounds.Top, r.Width - 4, bounds.Height), SystemColors.ControlText,
+                    DataGridViewContentAlignment.MiddleRight, false);
             }
         }
 
@@ -352,30 +358,60 @@ namespace DevExpress.XtraGrid.Views.Grid
             try { return string.Format(fmt, result); } catch (FormatException) { return fmt; }
         }
 
-        public void ShowRibbonPrintPreview() => ShowPrintPreview();
-
-        /// <summary>A print preview of the shown rows (columns scaled to the page width).</summary>
-        public void ShowPrintPreview()
+        /// <summary>
+        /// A print preview of the shown rows, columns fitted to the page width; without an installed
+        /// printer (which the preview dialog needs) the pages are drawn as pictures in a window.
+        /// </summary>
+        public void ShowRibbonPrintPreview()
         {
-            using (var doc = CreatePrintDocument(null))
-            using (var dlg = new PrintPreviewDialog { Document = doc, Width = 1000, Height = 750, UseAntiAlias = true })
-                dlg.ShowDialog(GridControl?.FindForm());
+            var owner = GridControl?.FindForm();
+            bool printers;
+            try { printers = PrinterSettings.InstalledPrinters.Count > 0; } catch (Exception e) when (e is InvalidPrinterException || e is System.ComponentModel.Win32Exception) { printers = false; }
+            if (printers)
+            {
+                using (var doc = CreatePrintDocument(null))
+                using (var dlg = new PrintPreviewDialog { Document = doc, Width = 1000, Height = 750, UseAntiAlias = true })
+                    dlg.ShowDialog(owner);
+                return;
+            }
+            var list = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true, FlowDirection = FlowDirection.TopDown, WrapContents = false, BackColor = Color.Gray };
+            int next = 0;
+            for (bool more = true; more && list.Controls.Count < 200;)
+            {
+                var page = new Bitmap(850, 1100);
+                using (var g = Graphics.FromImage(page))
+                {
+                    g.Clear(Color.White);
+                    more = DrawPage(g, new Rectangle(60, 60, 730, 980), ref next, null);
+                }
+                list.Controls.Add(new PictureBox { Image = page, Size = page.Size, Margin = new Padding(10) });
+            }
+            using (var f = new Form { Text = owner?.Text ?? "", Size = new Size(900, 700), StartPosition = FormStartPosition.CenterParent })
+            {
+                f.Controls.Add(list);
+                f.ShowDialog(owner);
+                foreach (PictureBox p in list.Controls) p.Image.Dispose();
+            }
         }
 
         internal PrintDocument CreatePrintDocument(string header)
         {
-            EnsureRows();
-            var cols = ShownColumns();
             var doc = new PrintDocument();
             int next = 0;
             doc.BeginPrint += (s, e) => next = 0;
-            doc.PrintPage += (s, e) =>
+            doc.PrintPage += (s, e) => e.HasMorePages = DrawPage(e.Graphics, e.MarginBounds, ref next, header);
+            return doc;
+        }
+
+        /// <summary>Draws one page of shown rows from visual row next on; true when rows are left for another page.</summary>
+        internal bool DrawPage(Graphics g, Rectangle m, ref int next, string header)
+        {
+            EnsureRows();
+            var cols = ShownColumns();
+            var font = Dgv?.Font ?? Control.DefaultFont;
+            using (var bold = new Font(font, FontStyle.Bold))
             {
-                var g = e.Graphics;
-                var font = Dgv?.Font ?? Control.DefaultFont;
-                var bold = new Font(font, FontStyle.Bold);
-                var m = e.MarginBounds;
-                float total = Math.Max(1, cols.Sum(c => c.GridCol?.Width ?? c.Width)), scale = Math.Min(1f, m.Width / total);
+                float total = Math.Max(1, cols.Sum(c => c.GridCol?.Width ?? c.Width)), scale = m.Width / total;
                 int line = (int)font.GetHeight(g) + 6, y = m.Top;
                 var fmt = new StringFormat { Trimming = StringTrimming.EllipsisCharacter, FormatFlags = StringFormatFlags.NoWrap, LineAlignment = StringAlignment.Center };
                 Action<Func<GridColumn, string>, Font> row = (text, f) =>
@@ -396,15 +432,14 @@ namespace DevExpress.XtraGrid.Views.Grid
                 for (; next < visual.Count && y + line <= m.Bottom; next++)
                 {
                     int h = visual[next];
-                    if (h < 0) { g.DrawString(GroupText(h, out _), bold, Brushes.Black, new RectangleF(m.Left, y, m.Width, line), fmt); y += line; }
+                    if (h < 0) { fmt.Alignment = StringAlignment.Near; g.DrawString(GroupText(h, out _), bold, Brushes.Black, new RectangleF(m.Left, y, m.Width, line), fmt); y += line; }
                     else row(c => KindOf(c) == CellKind.Check ? (ValueOf(h, c) is bool b && b ? "\u2713" : "") : TextOf(rows[h], c), font);
                 }
-                e.HasMorePages = next < visual.Count;
-                if (!e.HasMorePages && OptionsView.ShowFooter && y + line <= m.Bottom)
+                var more = next < visual.Count;
+                if (!more && OptionsView.ShowFooter && y + line <= m.Bottom)
                     row(c => c.SummaryItem.SummaryType == Data.SummaryItemType.None ? "" : SummaryText(c), bold);
-                bold.Dispose();
-            };
-            return doc;
+                return more;
+            }
         }
 
         #endregion
