@@ -20,32 +20,20 @@ Partial Class WaitForm1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.ProgressPanel1 = New DevExpress.XtraWaitForm.ProgressPanel()
-        Me.lblMessage = New DevExpress.XtraEditors.LabelControl()
         Me.SuspendLayout()
         '
         'ProgressPanel1
         '
-        Me.ProgressPanel1.Appearance.BackColor = System.Drawing.Color.Transparent
-        Me.ProgressPanel1.Appearance.Options.UseBackColor = True
         Me.ProgressPanel1.Location = New System.Drawing.Point(12, 12)
         Me.ProgressPanel1.Name = "ProgressPanel1"
         Me.ProgressPanel1.Size = New System.Drawing.Size(246, 40)
         Me.ProgressPanel1.TabIndex = 0
         '
-        'lblMessage
-        '
-        Me.lblMessage.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None
-        Me.lblMessage.Location = New System.Drawing.Point(12, 58)
-        Me.lblMessage.Name = "lblMessage"
-        Me.lblMessage.Size = New System.Drawing.Size(246, 13)
-        Me.lblMessage.TabIndex = 1
-        '
         'WaitForm1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(270, 83)
-        Me.Controls.Add(Me.lblMessage)
+        Me.ClientSize = New System.Drawing.Size(270, 64)
         Me.Controls.Add(Me.ProgressPanel1)
         Me.Name = "WaitForm1"
         Me.Text = "WaitForm1"
@@ -54,5 +42,4 @@ Partial Class WaitForm1
     End Sub
 
     Friend WithEvents ProgressPanel1 As DevExpress.XtraWaitForm.ProgressPanel
-    Friend WithEvents lblMessage As DevExpress.XtraEditors.LabelControl
 End Class

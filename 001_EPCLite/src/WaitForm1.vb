@@ -1,11 +1,11 @@
 ''' <summary>
-''' The wait form Utility.ShowWaitForm shows through SplashScreenManager. The message sent with
-''' SendCommand is shown under the progress animation.
+''' The wait form Utility.ShowWaitForm shows through SplashScreenManager. A message sent with
+''' SendCommand replaces the description under the progress animation.
 ''' </summary>
 Public Class WaitForm1
 
     Public Overrides Sub ProcessCommand(cmd As [Enum], arg As Object)
         MyBase.ProcessCommand(cmd, arg)
-        lblMessage.Text = If(arg Is Nothing, "", arg.ToString)
+        If arg IsNot Nothing AndAlso arg.ToString <> "" Then ProgressPanel1.Description = arg.ToString
     End Sub
 End Class

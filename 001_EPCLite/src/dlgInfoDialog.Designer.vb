@@ -73,7 +73,7 @@ Partial Class dlgInfoDialog
         Me.MinimizeBox = False
         Me.Name = "dlgInfoDialog"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "dlgInfoDialog"
         CType(Me.picIcon, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

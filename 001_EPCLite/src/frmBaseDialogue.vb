@@ -5,15 +5,10 @@
 Public Class frmBaseDialogue
 
     ''' <summary>
-    ''' Gives the dialog its fixed frame, the application icon and the OK/Cancel keys.
+    ''' Gives the dialog the application icon and the OK/Cancel keys.
     ''' </summary>
     Protected Sub SetupForm()
         Icon = Utility.GetAppIcon()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterParent
-        MinimizeBox = False
-        MaximizeBox = False
-        ShowInTaskbar = False
         AcceptButton = btnOK
         CancelButton = btnCancel
     End Sub

@@ -67,13 +67,15 @@ namespace CatalogServer
 				} catch (Exception) {
 					return;
 				}
-				ThreadPool.QueueUserWorkItem (_ => Handle (ctx));
+				new Thread (() => Handle (ctx)) { IsBackground = true }.Start ();
 			}
 		}
 
 		static void Handle (HttpListenerContext ctx)
 		{
 			var path = ctx.Request.Url.AbsolutePath;
+			// Mono's HttpListener can miss a request sent on a kept-alive connection: one request a connection.
+			ctx.Response.KeepAlive = false;
 			try {
 				if (path.EndsWith ("/DataServiceExt.asmx", StringComparison.OrdinalIgnoreCase))
 					Soap.Handle (ctx);

@@ -302,6 +302,7 @@ namespace DevExpress.XtraEditors
         protected override void ShowValue(object value)
         {
             var cb = Combo;
+            if (Properties.IsLoading) shownIndex = IndexOf(value);
             var idx = cb.Items.Count == Properties.Items.Count ? IndexOf(value) : -1;
             cb.SelectedIndex = idx;
             if (idx < 0 && cb.DropDownStyle != ComboBoxStyle.DropDownList) cb.Text = FormatValue(value);
@@ -572,16 +573,14 @@ namespace DevExpress.XtraEditors
 
     public class CheckEdit : BaseEdit
     {
+        bool raisedChecked;
+
         public CheckEdit() : this(new RepositoryItemCheckEdit()) { }
         public CheckEdit(RepositoryItemCheckEdit properties) : base(properties)
         {
             var cb = new CheckBox();
             SetInner(cb);
-            cb.CheckedChanged += (s, e) =>
-            {
-                UserChanged(cb.Checked);
-                OnCheckedChanged(EventArgs.Empty);
-            };
+            cb.CheckedChanged += (s, e) => UserChanged(cb.Checked);
             OnPropertiesChanged();
         }
 
@@ -589,18 +588,23 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemCheckEdit Properties => (RepositoryItemCheckEdit)base.Properties;
 
         public event EventHandler CheckedChanged;
-        protected virtual void OnCheckedChanged(EventArgs e) => CheckedChanged?.Invoke(this, e);
 
         CheckBox Box => (CheckBox)InnerControl;
         public bool Checked { get => Box.Checked; set => EditValue = value; }
+
+        protected override void OnEditValueChanged(EventArgs e)
+        {
+            if (Checked != raisedChecked) { raisedChecked = Checked; CheckedChanged?.Invoke(this, EventArgs.Empty); }
+            base.OnEditValueChanged(e);
+        }
 
         protected override string GetDisplayText() => Properties.Caption;
         protected override void SetText(string value) => Properties.Caption = value;
 
         protected override void ShowValue(object value)
         {
-            var on = value is bool b ? b : value != null && !(value is DBNull) && Convert.ToBoolean(value);
-            Box.Checked = on;
+            Box.Checked = value is bool b ? b : value != null && !(value is DBNull) && Convert.ToBoolean(value);
+            if (Properties.IsLoading) raisedChecked = Box.Checked;
         }
 
         protected override void OnPropertiesChanged()

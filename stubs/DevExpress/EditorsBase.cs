@@ -12,8 +12,6 @@ using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraEditors
 {
-    public interface IStyleController { }
-
     public enum ImageLocation { Default, TopCenter, TopLeft, TopRight, MiddleCenter, MiddleLeft, MiddleRight, BottomCenter, BottomLeft, BottomRight }
     public enum HighlightStyle { Default, Skinned, Standard, Standalone }
     public enum PopupFilterMode { Default, StartsWith, Contains }
@@ -45,6 +43,7 @@ namespace DevExpress.XtraEditors
         {
             this.properties = properties;
             SetStyle(ControlStyles.SupportsTransparentBackColor, true);
+            TabStop = false; // the inner control is the tab stop
             propsChanged = (s, e) => { if (!IsDisposed) OnPropertiesChanged(); };
             appearanceChanged = (s, e) => { if (!IsDisposed) properties.Appearance.ApplyTo(InnerControl ?? this); };
             properties.PropertiesChanged += propsChanged;
@@ -105,6 +104,7 @@ namespace DevExpress.XtraEditors
             if (Equals(editValue, value)) return;
             editValue = value;
             if (!byUser) ShowCurrentValue();
+            if (properties.IsLoading) return;
             OnTextChanged(EventArgs.Empty);
             if (byUser && properties.EditValueChangedFiringMode == EditValueChangedFiringMode.Buffered)
             {

@@ -222,6 +222,7 @@ namespace DevExpress.XtraEditors
     {
         DefaultBoolean allowHtmlDraw = DefaultBoolean.Default;
         object dataSource, lastValue;
+        bool valueRaised;
         IBindingList watched;
 
         public ListBoxControl()
@@ -279,15 +280,19 @@ namespace DevExpress.XtraEditors
             }
         }
 
+        /// <summary>SelectedValueChanged once per new value, whichever of the two WinForms raises it from.</summary>
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             base.OnSelectedIndexChanged(e);
-            if (!Equals(lastValue, SelectedValue)) OnSelectedValueChanged(EventArgs.Empty);
+            OnSelectedValueChanged(EventArgs.Empty);
         }
 
         protected override void OnSelectedValueChanged(EventArgs e)
         {
-            lastValue = SelectedValue;
+            var v = SelectedValue;
+            if (valueRaised && Equals(lastValue, v)) return;
+            valueRaised = true;
+            lastValue = v;
             base.OnSelectedValueChanged(e);
         }
 

@@ -39,8 +39,10 @@ namespace DevExpress.XtraEditors.Repository
         /// <summary>The text shown for value (a grid cell's text when it is not being edited).</summary>
         public virtual string GetDisplayText(object value) => value == null || value is DBNull ? "" : Convert.ToString(value);
 
-        public virtual void BeginInit() { }
-        public virtual void EndInit() { }
+        /// <summary>True between BeginInit and EndInit (designer code); the editor raises no change events then.</summary>
+        public bool IsLoading { get; private set; }
+        public virtual void BeginInit() => IsLoading = true;
+        public virtual void EndInit() => IsLoading = false;
     }
 
     public class RepositoryItemTextEdit : RepositoryItem
@@ -96,7 +98,7 @@ namespace DevExpress.XtraEditors.Repository
         }
 
         /// <summary>Designer code lists every button itself, so the default one goes.</summary>
-        public override void BeginInit() { if (defaultButton) Buttons.Clear(); }
+        public override void BeginInit() { base.BeginInit(); if (defaultButton) Buttons.Clear(); }
 
         public override BaseEdit CreateEditor() => new ButtonEdit(this);
     }
