@@ -58,7 +58,7 @@ Public Class EdgeViewScriptManager
 
     
     Private Sub GoToPanel(panelName As String, initArg As String)
-        Root.MainForm.GoToPanel(panelName)
+        Root.MainForm.GoToPanel(panelName, initArg)
     End Sub
 
     Private Sub ShowWebPage(ByRef url As String)

@@ -44,6 +44,7 @@ Public Class pnlAdminSlideshow
 
         Dim listItem As RepositoryItemPictureEdit = CType(gvw.Columns("Image").ColumnEdit, RepositoryItemPictureEdit)
         listItem.ShowMenu = True
+        listItem.ReadOnly = False
         ' The Image cell must hold a byte array, because SaveRow reads it as Byte().
         listItem.PictureStoreMode = DevExpress.XtraEditors.Controls.PictureStoreMode.ByteArray
 
@@ -93,10 +94,10 @@ Public Class pnlAdminSlideshow
         ' valIfNull.
         If Not row.HasVersion(version) Then
             Return valIfNull
-        ElseIf row.IsNull(fld) Then
+        ElseIf row.IsNull(row.Table.Columns(fld), version) Then
             Return valIfNull
         Else
-            Return row(fld)
+            Return row(fld, version)
         End If
     End Function
 

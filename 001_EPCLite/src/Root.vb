@@ -150,7 +150,7 @@ Public Class Root
     Private Shared Sub CheckRegistry()
         Dim KeyPath = "HKEY_CURRENT_USER\SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION"
         ' Make sure this version of IE is used
-        Dim ValueName = Application.ExecutablePath
+        Dim ValueName = IO.Path.GetFileName(Application.ExecutablePath)
         Dim KeyValue = 11000
         Try
             If CInt(Registry.GetValue(KeyPath, ValueName, 0)) <> KeyValue Then

@@ -224,9 +224,9 @@ Public Class ServiceWrapper
         End If
 
         ' The local rate changes only after the service accepted it, and the factor is then
-        ' recomputed. CDec parses with the current culture.
+        ' recomputed. The value is written with the invariant culture (frmSettings).
         If setting = "BaseMarkupRate" Then
-            _baseMarkupRate = CDec(value)
+            _baseMarkupRate = Decimal.Parse(value, Globalization.NumberFormatInfo.InvariantInfo)
             CheckExpressions()
         End If
 

@@ -163,7 +163,7 @@ Public Class Utility
         pathList.Add($"{My.Application.Info.DirectoryPath}\implspec\_common\img\{key}.jpg")
         pathList.Add($"{My.Application.Info.DirectoryPath}\implspec\_common\img\{key}.gif")
         For Each ic In pathList
-            If File.Exists(ic) Then Return Image.FromFile(ic)
+            If File.Exists(ic) Then Return Image.FromStream(New MemoryStream(File.ReadAllBytes(ic)))
         Next
         Return Nothing
     End Function

@@ -172,6 +172,7 @@ Public Class boGrid
             End If
         Next
         btnActions.Text = Root.Translator.TryGetString("btnActions.Caption", "Actions")
+        btnActions.DropDownControl = mnuActions
     End Sub
     Private Sub CustomAction_Click(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
         Dim ca As CustomAction = DirectCast(e.Item.Tag, CustomAction)

@@ -126,7 +126,10 @@ Public Class BoViewInfo
             ' already has.
             For Each c As DataColumn In returnRow.Table.Columns
                 If row.Table.Columns.Contains(c.ColumnName) Then
+                    Dim ro As Boolean = row.Table.Columns(c.ColumnName).ReadOnly
+                    row.Table.Columns(c.ColumnName).ReadOnly = False
                     row(c.ColumnName) = returnRow(c.ColumnName)
+                    row.Table.Columns(c.ColumnName).ReadOnly = ro
                 End If
             Next
         End If

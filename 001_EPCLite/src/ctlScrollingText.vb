@@ -52,7 +52,7 @@ Public Class ctlScrollingText
 
         ' Movement follows elapsed time, not tick count. For example, 40 ms at 50 px/s gives 2
         ' pixels.
-        Dim pixels As Integer = Convert.ToInt32(CDec((myTime - lastDrawTime).Milliseconds) / 1000 * pixelsPerSecond)
+        Dim pixels As Integer = Convert.ToInt32(CDec((myTime - lastDrawTime).TotalMilliseconds) / 1000 * pixelsPerSecond)
         offset -= pixels
         ' The label wraps to the right edge once its right end passes the left edge. For example,
         ' a label 200 px wide wraps at offset -200.

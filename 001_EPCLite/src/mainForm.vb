@@ -39,13 +39,14 @@ Public Class mainForm
 
     ''' <summary>
     ''' Creates the panel on first use (InitControls runs once), hides the active one and shows this.
-    ''' Unknown panel names do nothing.
+    ''' Unknown panel names do nothing. An initArg replaces the panel's init parameter when the panel is created.
     ''' </summary>
-    Public Sub GoToPanel(panelName As String)
+    Public Sub GoToPanel(panelName As String, Optional initArg As String = "")
         Dim pnl As IMainPanel = Nothing
         If Not _panels.TryGetValue(panelName, pnl) Then
             pnl = Utility.CreateMainPanel(panelName)
             If pnl Is Nothing Then Exit Sub
+            If initArg <> "" Then pnl.SetInitializationArgs(initArg)
             pnl.Control.Dock = DockStyle.Fill
             pnl.Control.Visible = False
             pnlHost.Controls.Add(pnl.Control)

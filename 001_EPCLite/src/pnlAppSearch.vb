@@ -173,6 +173,7 @@ Public Class pnlAppSearch
             Return
         End If
 
+        _populatingGrid = True
         Utility.ShowWaitForm("")
         Dim dt As DataTable
         Try

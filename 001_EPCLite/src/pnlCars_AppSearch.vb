@@ -256,6 +256,7 @@ Public Class pnlCars_AppSearch
             Return
         End If
 
+        _populatingGrid = True
         Utility.ShowWaitForm("")
         Dim ds As DataSet
         Dim dt As DataTable

@@ -159,6 +159,7 @@ Public Class pnlCars_ItemList
         Try
             data = Root.DataService.GetData("cat_ItemList_GetItems", args.ToArray()).Tables(0)
         Catch ex As Exception
+            Utility.HideWaitForm()
             ShowError(ex.Message)
             grdItems.DataSource = Nothing
             Return

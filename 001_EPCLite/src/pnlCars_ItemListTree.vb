@@ -237,7 +237,7 @@ Public Class pnlCars_ItemListTree
         If nd Is Nothing Then Return ""
         Dim result = ""
         Do Until nd Is Nothing
-            result = pathSeparator & nd.GetDisplayText(0) & result
+            result = pathSeparator & nd.GetDisplayText("Description") & result
             nd = nd.ParentNode
         Loop
         Return result

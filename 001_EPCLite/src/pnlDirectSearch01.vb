@@ -133,6 +133,7 @@ Public Class pnlDirectSearch01
         Dim pattern As String =  txtFilter.Text
         If (pattern.Trim.Length = 0) Then
             Me.lstFilter.DataSource = Nothing
+            Me.lastPattern = ""
             Return
         End If
         If (pattern <> Me.lastPattern) Then

@@ -59,6 +59,7 @@ Public Class pnlItemCross
     Public Sub Initialize() Implements IItemDetailPanel.Initialize
         If _isInitialized = False Then
             InitControls()
+            _isInitialized = True
         End If
     End Sub
 

@@ -55,6 +55,7 @@ Public Class pnlItemDataTable
             ' Settings are looked up by PanelName, so it must be set before Initialize.
             _inf.Load(Me.PanelName)
             InitControls()
+            _isInitialized = True
         End If
     End Sub
 

@@ -137,6 +137,7 @@ Public Class pnlItemList
         Try
             data = Root.DataService.GetData("cat_ItemList_GetItems", paramValues.ToArray()).Tables(0)
         Catch ex As Exception
+            Utility.HideWaitForm()
             Utility.ShowError(ex.Message)
             grd.DataSource = Nothing
             Return

@@ -185,7 +185,7 @@ Public Class pnlItemListTree : Implements IMainPanel
         While _Node IsNot Nothing
             ' The path is built from the leaf up to the root. For example, root "A" with leaf "B"
             ' and separator " > " gives " > A > B", which includes a leading separator.
-            sRet = pathSeparator + _Node.GetDisplayText(0) + sRet
+            sRet = pathSeparator + _Node.GetDisplayText("Description") + sRet
             _Node = _Node.ParentNode
         End While
         Return sRet

@@ -102,6 +102,7 @@ Public Class pnlItemSpecs
         If Not _isInitialized Then
             pnlEdit.Visible = CanEditContent
             InitControls()
+            _isInitialized = True
         End If
     End Sub
 
@@ -136,6 +137,7 @@ Public Class pnlItemSpecs
             Dim dlg As New dlgItemSpecs
             dlg.ShowEdit(ItemCode)
             dlg.Dispose()
+            Root.DataService.ClearLocalCache("ItemSpecs")
             Populate()
         End If
     End Sub

@@ -65,6 +65,7 @@ Public Class pnlItemStock
     Public Sub Initialize() Implements IItemDetailPanel.Initialize
         If _isInitialized Then Return
         InitControls()
+        _isInitialized = True
     End Sub
 
     Private Sub InitControls()

@@ -39,6 +39,7 @@ Public Class pnlItemTransactions
     Public Sub Initialize() Implements IItemDetailPanel.Initialize
         If Not _isInitialized Then
             InitControls()
+            _isInitialized = True
         End If
     End Sub
 

@@ -301,6 +301,7 @@ Public Class pnlSearchGeneral
             Utility.HideWaitForm()
 
             Utility.ShowError(ex.Message)
+            tmr.Enabled = True
             Exit Sub
         End Try
 

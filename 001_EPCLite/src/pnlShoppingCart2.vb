@@ -76,7 +76,7 @@ Public Class pnlShoppingCart2
         butRemove.Tag = "DELETE"
         Dim btnImg As System.Drawing.Image = Utility.GetResImage("ShoppingCart_RemoveItem")
         With butRemove
-            If (Not butRemove Is Nothing) Then
+            If (Not btnImg Is Nothing) Then
                 .Kind = ButtonPredefines.Glyph
                 .Image = btnImg
             End If
@@ -450,8 +450,7 @@ Public Class pnlShoppingCart2
                 Try
                     ' The row is removed locally only after the server call succeeds. On an
                     ' exception it stays visible.
-                    Root.DataService.ShoppingCart_SetItem(itemCode, 0)
-                    dr.Table.Rows.Remove(dr)
+                    If Root.DataService.ShoppingCart_SetItem(itemCode, 0) > -1 Then dr.Table.Rows.Remove(dr)
                 Catch ex As Exception
                     Utility.ShowError(ex.Message)
                 End Try

@@ -44,12 +44,14 @@ namespace CatalogServer
 
 		static IEnumerable<string> AllCodes => Rows ("Items").Select (r => (string)r ["ItemCode"]);
 
+		/// <summary>Item codes and cross reference numbers containing the pattern (as cat_GetMatchingItems2 matches them, so a
+		/// cross reference sent by GoToRefNo is found); fullTcd would add the whole TCD, which has no data here.</summary>
 		public static object cat_GetMatchingPatterns (Call c)
 		{
 			var p = Norm (c.Str (0));
 			var t = NewTable ("Patterns", "match");
 			if (p != "") {
-				var refs = Bool (c.Arg (1)) ? Rows ("ItemCross").Select (r => (string)r ["RefNo"]) : new string[0];
+				var refs = Rows ("ItemCross").Select (r => (string)r ["RefNo"]);
 				foreach (var m in AllCodes.Concat (refs).Where (x => Norm (x).Contains (p)).Distinct ().OrderBy (x => x).Take (50))
 					t.Rows.Add (m);
 			}
@@ -83,7 +85,7 @@ namespace CatalogServer
 			Items (c, Rows ("Items").Where (r => (bool)r ["IsNew"]).OrderByDescending (r => r ["Created"]).Select (r => (string)r ["ItemCode"]));
 
 		static IEnumerable<DataRow> TypesOf (string itemCode) =>
-			Rows ("ItemApps").Where (a => (string)a ["ItemCode"] == itemCode).Select (a => Rows ("ModelTypes").First (t => t ["TypeId"].Equals (a ["TypeId"])));
+			Rows ("ItemApps").Where (a => (string)a ["ItemCode"] == itemCode).Select (a => Rows ("ModelTypes").FirstOrDefault (t => t ["TypeId"].Equals (a ["TypeId"]))).Where (t => t != null);
 
 		static DataRow ModelOf (DataRow type) => Rows ("Models").First (m => m ["ModelId"].Equals (type ["ModelId"]));
 

@@ -32,11 +32,12 @@ namespace CatalogServer
 			return cols.Length > 0 ? cols : BoTable (obj).Columns.Cast<DataColumn> ().Select (x => x.ColumnName).ToArray ();
 		}
 
-		/// <summary>The object's rows (its Filter; an ItemCode or a pattern when given), in the columns of the object.</summary>
+		/// <summary>The object's rows (its Filter; an ItemCode or a pattern when given), in the columns of the object;
+		/// an item's rows come without ItemCode (the item editors send it with each save, as for the list).</summary>
 		static DataSet BoList (Call c, DataRow obj, IEnumerable<DataRow> only, object item = null)
 		{
 			var src = BoTable (obj);
-			var cols = BoColumns (obj);
+			var cols = BoColumns (obj).Where (n => item == null || !n.Equals ("ItemCode", StringComparison.OrdinalIgnoreCase)).ToArray ();
 			var t = new DataTable ((string)obj ["ObjectName"]);
 			foreach (var n in cols)
 				t.Columns.Add (n, src.Columns [n].DataType).AutoIncrement = src.Columns [n].AutoIncrement;

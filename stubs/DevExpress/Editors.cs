@@ -56,6 +56,10 @@ namespace DevExpress.XtraEditors
         public bool UseOptimizedRendering { get; set; }
 
         protected override Control CreateInner() => new TextBox { Multiline = true, AutoSize = false, AcceptsReturn = true, BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle };
+        // Lines end in CRLF, as in a Windows multi-line edit (Mono's text box gives LF).
+        static string Crlf(string s) => s.Replace("\r\n", "\n").Replace("\n", "\r\n");
+        protected override object ParseText(string text) => Crlf(text);
+        protected override string GetDisplayText() => Crlf(base.GetDisplayText());
 
         protected override void OnPropertiesChanged()
         {
@@ -105,7 +109,8 @@ namespace DevExpress.XtraEditors
             bar.SuspendLayout();
             foreach (Control c in bar.Controls) c.Dispose();
             bar.Controls.Clear();
-            var hide = Properties.TextEditStyle == TextEditStyles.HideTextEditor;
+            // A drop-down list stays shown: its own arrow is the drop-down button DevExpress would still show.
+            var hide = Properties.TextEditStyle == TextEditStyles.HideTextEditor && !(InnerControl is ComboBox);
             InnerControl.Visible = !hide;
             bar.Dock = hide ? DockStyle.Fill : DockStyle.Right;
             int width = 0, index = 0;
@@ -120,7 +125,8 @@ namespace DevExpress.XtraEditors
                     FlatStyle = FlatStyle.Flat, TabStop = false, Dock = DockStyle.Right, Enabled = b.Enabled,
                     Image = b.Image, Glyph = b.Image == null ? Glyph(b) : "", Margin = Padding.Empty, Tag = b
                 };
-                btn.Width = b.Width > 0 ? b.Width : b.Image != null ? b.Image.Width + 6 : Math.Max(20, TextRenderer.MeasureText(btn.Glyph, btn.Font).Width + 8);
+                // Predefined buttons are 20 wide, as the grid draws them in a cell (a click there opens this editor).
+                btn.Width = b.Width > 0 ? b.Width : b.Image != null ? b.Image.Width + 6 : b.Kind != ButtonPredefines.Glyph ? 20 : Math.Max(20, TextRenderer.MeasureText(btn.Glyph, btn.Font).Width + 8);
                 if (hide && Properties.Buttons.Count == 1) btn.Dock = DockStyle.Fill;
                 btn.Click += (s, e) => OnButtonClick((EditorButton)((Control)s).Tag);
                 bar.Controls.Add(btn);
@@ -155,6 +161,7 @@ namespace DevExpress.XtraEditors
                 case ButtonPredefines.Ellipsis: return "...";
                 case ButtonPredefines.Delete: case ButtonPredefines.Close: case ButtonPredefines.Clear: return "X";
                 case ButtonPredefines.OK: case ButtonPredefines.Apply: return "OK";
+                case ButtonPredefines.Redo: return "\u21BB";
                 case ButtonPredefines.Right: case ButtonPredefines.SpinRight: return ">";
                 case ButtonPredefines.Left: case ButtonPredefines.SpinLeft: return "<";
                 case ButtonPredefines.Plus: return "+";
@@ -190,7 +197,12 @@ namespace DevExpress.XtraEditors
         const decimal Limit = 999999999999m;
         NumericUpDown Spin => (NumericUpDown)InnerControl;
         protected override Control CreateInner() => new NumericUpDown { Minimum = -Limit, Maximum = Limit };
-        protected override void HookInner(Control c) => ((NumericUpDown)c).ValueChanged += (s, e) => UserChanged(Spin.Value);
+        protected override void HookInner(Control c)
+        {
+            ((NumericUpDown)c).ValueChanged += (s, e) => UserChanged(Spin.Value);
+            // Typed digits are the value at once (Enter in a grid cell commits before the spin parses its text).
+            c.TextChanged += (s, e) => { if (decimal.TryParse(c.Text, NumberStyles.Number, CultureInfo.CurrentCulture, out var d)) UserChanged(d); };
+        }
         protected override string GetDisplayText() => FormatValue(EditValue);
 
         protected override void ShowValue(object value)
@@ -464,7 +476,7 @@ namespace DevExpress.XtraEditors
         public override void ShowPopup()
         {
             if (IsPopupOpen || Properties.ReadOnly) return;
-            var list = new CheckedListBox { CheckOnClick = true, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false };
+            var list = new CheckedListBox { CheckOnClick = true, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false, Font = Font };
             foreach (var i in Properties.Items) list.Items.Add(i, i.CheckState);
             list.Width = Math.Max(Width, 120);
             list.Height = Math.Min(300, Math.Max(1, list.Items.Count) * list.ItemHeight + 6);
@@ -624,7 +636,29 @@ namespace DevExpress.XtraEditors
         public PictureEdit(RepositoryItemPictureEdit properties) : base(properties)
         {
             SetInner(new PictureBox());
+            Box.MouseUp += (s, e) => { if (e.Button == MouseButtons.Right && Properties.ShowMenu) ShowMenu(e.Location); };
             OnPropertiesChanged();
+        }
+
+        /// <summary>The image menu: Load (a file), Paste and Delete, disabled in a read-only editor.</summary>
+        void ShowMenu(Point at)
+        {
+            var m = new ContextMenuStrip();
+            m.Items.Add("Load...", null, (s, e) =>
+            {
+                using (var d = new OpenFileDialog { Filter = "Images|*.png;*.jpg;*.jpeg;*.gif;*.bmp|All files|*.*" })
+                    if (d.ShowDialog(this) == DialogResult.OK) SetByUser(Image.FromStream(new MemoryStream(File.ReadAllBytes(d.FileName))));
+            });
+            m.Items.Add("Paste", null, (s, e) => SetByUser(Clipboard.GetImage())).Enabled = Clipboard.ContainsImage();
+            m.Items.Add("Delete", null, (s, e) => SetByUser(null));
+            foreach (ToolStripItem i in m.Items) i.Enabled &= !Properties.ReadOnly;
+            m.Show(Box, at);
+        }
+
+        void SetByUser(Image img)
+        {
+            UserChanged(Properties.PictureStoreMode == PictureStoreMode.ByteArray && img != null ? (object)ToBytes(img) : img);
+            ShowCurrentValue();
         }
 
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]

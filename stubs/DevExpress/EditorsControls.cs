@@ -105,7 +105,7 @@ namespace DevExpress.XtraEditors
 
         protected override void OnTextChanged(EventArgs e)
         {
-            if (!settingText && base.Text != (allowHtml ? HtmlText.Strip(raw) : raw)) { Text = base.Text; return; }
+            if (!settingText && base.Text != (allowHtml ? HtmlText.Strip(raw) : raw)) Text = base.Text;
             base.OnTextChanged(e);
         }
 
@@ -211,10 +211,45 @@ namespace DevExpress.XtraEditors
             Controls.SetChildIndex(splitter, 1);
             Controls.SetChildIndex(fixedP, 2);
             ResumeLayout(true);
+            PlacePanels();
         }
 
-        public void BeginInit() { }
-        public void EndInit() { }
+        protected override void OnSizeChanged(EventArgs e)
+        {
+            base.OnSizeChanged(e);
+            PlacePanels();
+        }
+
+        protected override void ScaleControl(SizeF factor, BoundsSpecified specified)
+        {
+            position = (int)Math.Round(position * (horizontal ? factor.Width : factor.Height));
+            base.ScaleControl(factor, specified);
+        }
+
+        /// <summary>Gives the panels their place at once, also while designer code holds the layout, so the panels' anchored children measure against the real size.</summary>
+        void PlacePanels()
+        {
+            var r = ClientRectangle;
+            if (visibility != SplitPanelVisibility.Both) { panel1.Bounds = r; panel2.Bounds = r; return; }
+            var fixedP = FixedPanelControl;
+            int total = horizontal ? r.Width : r.Height, bar = horizontal ? splitter.Width : splitter.Height;
+            Func<int, int, Rectangle> part = (start, len) => horizontal ? new Rectangle(start, 0, Math.Max(0, len), r.Height) : new Rectangle(0, start, r.Width, Math.Max(0, len));
+            fixedP.Bounds = part(fixedP == panel1 ? 0 : total - position, position);
+            (fixedP == panel1 ? (Control)panel2 : panel1).Bounds = part(fixedP == panel1 ? position + bar : 0, total - position - bar);
+        }
+
+        bool initializing;
+
+        /// <summary>The panels hold their layout while designer code fills them; EndInit places them, so their children's anchors measure against the final size.</summary>
+        public void BeginInit() { if (initializing) return; initializing = true; panel1.SuspendLayout(); panel2.SuspendLayout(); }
+        public void EndInit()
+        {
+            if (!initializing) return;
+            initializing = false;
+            PlacePanels();
+            panel1.ResumeLayout(false);
+            panel2.ResumeLayout(false);
+        }
     }
 
     /// <summary>A list box over Items or the rows of DataSource; without a ValueMember an item is its own value.</summary>
@@ -228,7 +263,8 @@ namespace DevExpress.XtraEditors
         public ListBoxControl()
         {
             IntegralHeight = false;
-            Items.Changed += (s, e) => { if (dataSource != null) DataSource = null; else Refill(); };
+            // Unbound items keep an entry selected (the first one after the list was empty).
+            Items.Changed += (s, e) => { if (dataSource != null) DataSource = null; else { var i = SelectedIndex; Refill(); if (base.Items.Count > 0) SelectedIndex = Math.Min(Math.Max(i, 0), base.Items.Count - 1); } };
             Appearance.Changed += (s, e) => Appearance.ApplyTo(this);
             Format += (s, e) => { if (allowHtmlDraw == DefaultBoolean.True) e.Value = HtmlText.Strip(Convert.ToString(e.Value)); };
         }
@@ -239,6 +275,8 @@ namespace DevExpress.XtraEditors
         public HighlightStyle HighlightedItemStyle { get; set; }
         public bool ItemAutoHeight { get; set; }
         public int ItemCount => base.Items.Count;
+        /// <summary>An index past the items (0 on an empty list) is ignored.</summary>
+        public new int SelectedIndex { get => base.SelectedIndex; set { if (value < base.Items.Count) base.SelectedIndex = value; } }
 
         /// <summary>A list (DataTable, IList, ...) whose rows become the items; the first one is selected.</summary>
         public new object DataSource

@@ -185,6 +185,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         {
             rebuilding = true;
             dirty = false;
+            // An in-place editor whose row left the data source goes with it.
+            if (activeEditor != null && RowAt(editHandle)?.Row.RowState is DataRowState s && (s == DataRowState.Detached || s == DataRowState.Deleted)) CloseEditor(false);
             int prev = focused, h = GridControl.InvalidRowHandle;
             var keep = RowAt(focused);
             var added = focused == GridControl.NewItemRowHandle && newRow == null ? pendingFocusRow : null;

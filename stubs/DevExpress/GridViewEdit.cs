@@ -463,7 +463,8 @@ namespace DevExpress.XtraGrid.Views.Grid
                     int span = Math.Max(1, col.OptionsEditForm.RowSpan);
                     ed.Size = new Size(220, ri is RepositoryItemMemoEdit || ri is RepositoryItemPictureEdit ? Math.Max(66, 22 * span) : 22 * span);
                     ed.Margin = new Padding(3, 3, 12, 3);
-                    if (!col.OptionsColumn.AllowEdit || col.OptionsColumn.ReadOnly || col.IsUnbound || GetDataColumn(col.FieldName) == null) SetReadOnly(ed);
+                    // An edit form locks only ReadOnly columns; AllowEdit applies to cell editors.
+                    if (col.OptionsColumn.ReadOnly || col.IsUnbound || GetDataColumn(col.FieldName) == null) SetReadOnly(ed);
                     else fields.Add(new KeyValuePair<GridColumn, BaseEdit>(col, ed));
                     editors[col.FieldName] = ed;
                     table.Controls.Add(new Label { Text = col.DisplayCaption, AutoSize = true, Anchor = AnchorStyles.Left, Margin = new Padding(3, 6, 3, 3) });

@@ -213,7 +213,7 @@ namespace DevExpress.Utils
             if (string.IsNullOrEmpty(s)) return s ?? "";
             s = Regex.Replace(s, "<br\\s*/?>", "\n", RegexOptions.IgnoreCase);
             s = Regex.Replace(s, "</?[a-zA-Z][^<>]*>", "");
-            return s.Replace("&lt;", "<").Replace("&gt;", ">").Replace("&amp;", "&").Replace("&nbsp;", " ");
+            return System.Net.WebUtility.HtmlDecode(s).Replace('\u00A0', ' ');
         }
 
         /// <summary>The first &lt;href=...&gt; target in s, or null.</summary>

@@ -13,6 +13,28 @@ Namespace MyDataServiceExt
         Implements EPCLite.MyDataServiceExt.DataServiceExtSoap
         
         ''' <summary>
+        ''' Mono's HttpWebRequest can post the completion of a blocking WCF call to the calling
+        ''' thread's SynchronizationContext; on the UI thread, which waits for that call, it never
+        ''' runs. The blocking calls are made without that context.
+        ''' </summary>
+        Private Function WithoutContext(Of T)(ByVal operation As Func(Of T)) As T
+            Dim context = System.Threading.SynchronizationContext.Current
+            System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Try
+                Return operation()
+            Finally
+                System.Threading.SynchronizationContext.SetSynchronizationContext(context)
+            End Try
+        End Function
+        
+        Private Sub WithoutContext(ByVal operation As Action)
+            WithoutContext(Function() As Object
+                               operation()
+                               Return Nothing
+                           End Function)
+        End Sub
+        
+        ''' <summary>
         ''' Each operation keeps three delegates for InvokeAsync: begin, end and completion. They
         ''' stay Nothing until the first Async call of that operation.
         ''' </summary>
@@ -139,7 +161,7 @@ Namespace MyDataServiceExt
         ''' expires. Faults and timeouts surface as exceptions from this call.
         ''' </summary>
         Public Function GetFile(ByVal storage As String, ByVal relativePath As String) As EPCLite.MyDataServiceExt.DataResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.GetFile
-            Return MyBase.Channel.GetFile(storage, relativePath)
+            Return WithoutContext(Function() Me.Channel.GetFile(storage, relativePath))
         End Function
         
         ''' <summary>
@@ -224,7 +246,7 @@ Namespace MyDataServiceExt
         ''' no cache of its own.
         ''' </summary>
         Public Function GetData(ByVal storage As String, ByVal method As String, ByVal args() As Object, ByVal cacheKey As String, ByVal cacheDurationMinutes As Integer) As EPCLite.MyDataServiceExt.DataResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.GetData
-            Return MyBase.Channel.GetData(storage, method, args, cacheKey, cacheDurationMinutes)
+            Return WithoutContext(Function() Me.Channel.GetData(storage, method, args, cacheKey, cacheDurationMinutes))
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -280,7 +302,7 @@ Namespace MyDataServiceExt
         End Sub
         
         Public Function GetDataSet(ByVal storage As String, ByVal method As String, ByVal args() As Object, ByVal cacheKey As String, ByVal cacheDurationMinutes As Integer) As EPCLite.MyDataServiceExt.DataSetResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.GetDataSet
-            Return MyBase.Channel.GetDataSet(storage, method, args, cacheKey, cacheDurationMinutes)
+            Return WithoutContext(Function() Me.Channel.GetDataSet(storage, method, args, cacheKey, cacheDurationMinutes))
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -333,7 +355,7 @@ Namespace MyDataServiceExt
         End Sub
         
         Public Function GetBlob(ByVal storage As String, ByVal args() As Object) As EPCLite.MyDataServiceExt.DataResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.GetBlob
-            Return MyBase.Channel.GetBlob(storage, args)
+            Return WithoutContext(Function() Me.Channel.GetBlob(storage, args))
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -382,7 +404,7 @@ Namespace MyDataServiceExt
         End Sub
         
         Public Function GetValue(ByVal storage As String, ByVal method As String, ByVal args() As Object) As EPCLite.MyDataServiceExt.SimpleResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.GetValue
-            Return MyBase.Channel.GetValue(storage, method, args)
+            Return WithoutContext(Function() Me.Channel.GetValue(storage, method, args))
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -432,7 +454,7 @@ Namespace MyDataServiceExt
         End Sub
         
         Public Function Execute(ByVal storage As String, ByVal method As String, ByVal args() As Object) As EPCLite.MyDataServiceExt.SimpleResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.Execute
-            Return MyBase.Channel.Execute(storage, method, args)
+            Return WithoutContext(Function() Me.Channel.Execute(storage, method, args))
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
@@ -487,7 +509,7 @@ Namespace MyDataServiceExt
         ''' </summary>
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
         Public Function BatchExecute(ByVal request As EPCLite.MyDataServiceExt.BatchExecuteRequest) As EPCLite.MyDataServiceExt.BatchExecuteResponse Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.BatchExecute
-            Return MyBase.Channel.BatchExecute(request)
+            Return WithoutContext(Function() Me.Channel.BatchExecute(request))
         End Function
         
         Public Function BatchExecute(ByVal storage As String, ByVal method As String, ByVal argsDataSet() As Byte) As EPCLite.MyDataServiceExt.SimpleResponse
@@ -643,7 +665,7 @@ Namespace MyDataServiceExt
         ''' Returns no value, so failures reach the caller only as exceptions.
         ''' </summary>
         Public Sub ClearCache(ByVal storage As String) Implements EPCLite.MyDataServiceExt.DataServiceExtSoap.ClearCache
-            MyBase.Channel.ClearCache(storage)
+            WithoutContext(Sub() Me.Channel.ClearCache(storage))
         End Sub
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
