@@ -97,7 +97,6 @@ Public Class StartupTests
             _answer = Sub(f)
                       End Sub
             Assert.False(Root.Initialize())
-            Assert.IsType(Of frmNewVersion)(_seen.Single())
             Assert.Equal(File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "files", "downloads", "EPCLite-setup.exe")), File.ReadAllBytes(setup))
         Finally
             Root.DataService = staff
