@@ -74,7 +74,7 @@ namespace CatalogServer
 		static void Handle (HttpListenerContext ctx)
 		{
 			var path = ctx.Request.Url.AbsolutePath;
-			// Mono's HttpListener can miss a request sent on a kept-alive connection: one request a connection.
+			// One request a connection.
 			ctx.Response.KeepAlive = false;
 			try {
 				if (path.EndsWith ("/DataServiceExt.asmx", StringComparison.OrdinalIgnoreCase))
