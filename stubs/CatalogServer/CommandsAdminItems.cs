@@ -29,8 +29,13 @@ namespace CatalogServer
 		{
 			var item = Item (itemCode);
 			var pics = Store.Table ("ItemPhotos");
-			if (g != Guid.Empty && !pics.AsEnumerable ().Any (r => (string)r ["ItemCode"] == (string)item ["ItemCode"] && (Guid)r ["PhotoGuid"] == g))
-				pics.Rows.Add (item ["ItemCode"], g, first ? 0 : pics.AsEnumerable ().Where (r => (string)r ["ItemCode"] == (string)item ["ItemCode"]).Select (r => (int)r ["SortNr"]).DefaultIfEmpty ().Max () + 1);
+			var own = pics.AsEnumerable ().Where (r => (string)r ["ItemCode"] == (string)item ["ItemCode"]).ToList ();
+			var sort = own.Select (r => (int)r ["SortNr"]).DefaultIfEmpty ();
+			var row = own.FirstOrDefault (r => (Guid)r ["PhotoGuid"] == g);
+			if (g != Guid.Empty && row == null)
+				row = pics.Rows.Add (item ["ItemCode"], g, sort.Max () + 1);
+			if (first && row != null)
+				row ["SortNr"] = sort.Min () - 1;
 			if (first || item.IsNull ("FirstPhotoGuid"))
 				item ["FirstPhotoGuid"] = g == Guid.Empty ? (object)DBNull.Value : g;
 			return Success ();
