@@ -245,7 +245,15 @@ namespace DevExpress.XtraEditors
             HasOwnArrow && (b.Kind == ButtonPredefines.Combo || b.Kind == ButtonPredefines.DropDown);
 
         public virtual bool IsPopupOpen => InnerControl is ComboBox c && c.DroppedDown;
-        public virtual void ShowPopup() { if (InnerControl is ComboBox c && c.IsHandleCreated) c.DroppedDown = true; }
+        public virtual void ShowPopup()
+        {
+            if (!(InnerControl is ComboBox c && c.IsHandleCreated)) return;
+            c.DroppedDown = true;
+            // The drop-down closes with its form (Mono leaves it on screen when a dialog closes).
+            var f = FindForm();
+            if (f != null) { f.VisibleChanged -= CloseWithForm; f.VisibleChanged += CloseWithForm; }
+        }
+        void CloseWithForm(object sender, EventArgs e) { if (!((Form)sender).Visible) ClosePopup(); }
         public virtual void ClosePopup() { if (InnerControl is ComboBox c && c.IsHandleCreated) c.DroppedDown = false; }
 
         protected override void OnButtonClick(EditorButton b)
