@@ -44,23 +44,6 @@ Public Class AdminTestsA
         Return items.SelectMany(Function(x) {x}.Concat(Elements(x.Elements)))
     End Function
 
-    Private Shared Function Pump(cond As Func(Of Boolean)) As Boolean
-        Dim until = DateTime.Now.AddSeconds(15)
-        While Not cond() AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
-    End Function
-
     Private Shared Function View(parent As Control, Optional grid As String = "grd") As GridView
         Return CType(Find(Of GridControl)(parent, grid).MainView, GridView)
     End Function

@@ -43,23 +43,6 @@ Public Class AdminTestsB
         Return panels(name).Control
     End Function
 
-    Private Shared Function Pump(cond As Func(Of Boolean)) As Boolean
-        Dim until = DateTime.Now.AddSeconds(15)
-        While Not cond() AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
-    End Function
-
     ''' <summary>Calls the handler the designer (or the panel) wires to an event.</summary>
     Private Shared Sub Raise(target As Object, handler As String, Optional e As Object = Nothing)
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, e})

@@ -5,34 +5,6 @@ Imports DevExpress.XtraGrid.Views.Grid
 ' Modal dialogs the panels show are answered by a timer, as a user would answer them.
 Public Class CartOrderTests
 
-    ''' <summary>A Friend control or private member of a form or panel.</summary>
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim t = o.GetType()
-        Const flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
-        While t IsNot Nothing
-            Dim p = t.GetProperty(name, flags Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            Dim f = t.GetField(name, flags Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
-    ''' <summary>Calls the handler the designer or InitControls wires.</summary>
-    Private Shared Sub Raise(o As Object, handler As String, ParamArray args() As Object)
-        o.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(root As Control) As T
-        For Each c As Control In root.Controls
-            If TypeOf c Is T Then Return DirectCast(c, T)
-            Dim inner = Find(Of T)(c)
-            If inner IsNot Nothing Then Return inner
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Clicks a bar button where the panel's toolbar shows it.</summary>
     Private Shared Sub Click(panel As Control, barItem As String)
         Dim caption = CStr(Member(panel, barItem).Caption)

@@ -39,41 +39,6 @@ Public Class CatalogueTests
         _main.Dispose()
     End Sub
 
-    Private Shared Function Member(o As Object, name As String) As Object
-        Const flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
-        Dim t = o.GetType()
-        While t IsNot Nothing
-            Dim p = t.GetProperty(name, flags Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            Dim f = t.GetField(name, flags Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
-    Private Shared Sub Raise(o As Object, handler As String, ParamArray args() As Object)
-        o.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
-    End Sub
-
-    Private Shared Function Pump(cond As Func(Of Boolean), Optional seconds As Integer = 15) As Boolean
-        Dim stopAt = Date.Now.AddSeconds(seconds)
-        While Not cond() AndAlso Date.Now < stopAt
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
-    Private Shared Function Find(Of T As Control)(root As Control) As T
-        For Each c As Control In root.Controls
-            If TypeOf c Is T Then Return DirectCast(c, T)
-            Dim inner = Find(Of T)(c)
-            If inner IsNot Nothing Then Return inner
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Opens the panel by its name, as the main window's navigation does.</summary>
     Private Function Open(Of T As Control)(name As String) As T
         _main.GoToPanel(name)

@@ -42,24 +42,6 @@ Public Class ItemDetailTests
         _guard.Dispose()
     End Sub
 
-    ''' <summary>Processes messages until the condition holds (background loads finish here).</summary>
-    Private Shared Function Pump(cond As Func(Of Boolean)) As Boolean
-        Dim until = DateTime.Now.AddSeconds(15)
-        While Not cond() AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
-    End Function
-
     ''' <summary>Calls the handler the designer wires (e.g. a bar item's ItemClick).</summary>
     Private Shared Sub Click(target As Object, handler As String)
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, Nothing})

@@ -29,19 +29,6 @@ Public Class ShellTests
         _tmr.Dispose()
     End Sub
 
-    ''' <summary>A Friend control or private member of a form.</summary>
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim t = o.GetType()
-        Dim withEventsField = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
-        If withEventsField IsNot Nothing Then Return withEventsField.GetValue(o)
-        While t IsNot Nothing
-            Dim f = t.GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
     ''' <summary>Clicks a bar button of the main window (the handler its designer wires).</summary>
     Private Shared Sub Click(main As mainForm, button As String)
         GetType(mainForm).GetMethod(button & "_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, {Nothing, Nothing})

@@ -18,12 +18,6 @@ Public Class StartupTests
         _tmr.Dispose()
     End Sub
 
-    Private Shared Function Member(o As Object, name As String) As Object
-        Const flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
-        Dim withEventsField = o.GetType().GetProperty(name, flags)
-        Return If(withEventsField IsNot Nothing, withEventsField.GetValue(o), o.GetType().GetField(name, flags).GetValue(o))
-    End Function
-
     <Fact>
     Public Sub ActivatedInstallationStartsWithSettingsAndTranslations()
         StartAsCustomer()
