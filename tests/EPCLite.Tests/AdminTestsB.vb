@@ -15,15 +15,6 @@ Public Class AdminTestsB
     Private _host As Form
     Private ReadOnly _timers As New List(Of Timer)
 
-    ''' <summary>On Mono the test host gives My.Settings no applicationSettings: the server URLs are set here.</summary>
-    Public Sub New()
-        Dim flags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
-        Dim settings = GetType(Utility).Assembly.GetType("EPCLite.My.MySettings")
-        Dim my = CType(settings.GetProperty("Default", flags).GetValue(Nothing), Configuration.ApplicationSettingsBase)
-        my("RootUrl") = "http://127.0.0.1:18080/"
-        my("AppServerUrl") = "http://127.0.0.1:18080/AppServer02/EpcLite2.ashx"
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         _timers.ForEach(Sub(t) t.Dispose())
         _host?.Dispose()

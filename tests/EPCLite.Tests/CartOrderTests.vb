@@ -52,10 +52,6 @@ Public Class CartOrderTests
 
     Private Shared Function OpenMain() As mainForm
         Dim main As New mainForm()
-        ' Mono reads application settings from the test host's own config: point RootUrl (web
-        ' resources: images, HTML, reports) at the test server as App.config says.
-        Dim settings = GetType(mainForm).Assembly.GetType("EPCLite.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        settings("RootUrl") = "http://127.0.0.1:18080/"
         main.Show()
         Pump(Function() Root.MainForm Is main)
         Return main

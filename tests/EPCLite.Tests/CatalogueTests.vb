@@ -18,9 +18,6 @@ Public Class CatalogueTests
 
     Public Sub New()
         StartAsCustomer()
-        ' Mono gives the test host no applicationSettings: the web resources are on the test server.
-        Dim settings = GetType(mainForm).Assembly.GetType("EPCLite.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        settings("RootUrl") = "http://127.0.0.1:18080/"
         AddHandler _answer.Tick, Sub()
                                      Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
                                      If f IsNot Nothing AndAlso _handler(f) Then _handler = Function(x) False

@@ -10,16 +10,10 @@ Public Class ItemDetailTests
     Implements IDisposable
 
     ''' <summary>
-    ''' On Mono the test host gives My.Settings no applicationSettings, so RootUrl (the images the
-    ''' grids load) and AppServerUrl are pointed at the test server here, and images that failed to
-    ''' load are tried again.
+    ''' Images that failed to load are tried again.
     ''' </summary>
     Public Sub New()
         Dim flags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
-        Dim settings = GetType(Utility).Assembly.GetType("EPCLite.My.MySettings")
-        Dim my = CType(settings.GetProperty("Default", flags).GetValue(Nothing), Configuration.ApplicationSettingsBase)
-        my("RootUrl") = "http://127.0.0.1:18080/"
-        my("AppServerUrl") = "http://127.0.0.1:18080/AppServer02/EpcLite2.ashx"
         Answers.Clear()
         Dim images = CType(GetType(Utility).GetField("WebImages", flags).GetValue(Nothing), Dictionary(Of String, Drawing.Image))
         For Each key In images.Where(Function(kv) kv.Value Is Nothing).Select(Function(kv) kv.Key).ToList()

@@ -12,11 +12,6 @@ Public Class ShellTests
     ''' <summary>Answers a modal dialog (returns True when it did); other dialogs are closed with OK.</summary>
     Private _answer As Func(Of Form, Boolean) = Function(f) False
 
-    Public Sub New()
-        Dim settings = GetType(mainForm).Assembly.GetType("EPCLite.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        settings("RootUrl") = "http://127.0.0.1:18080/"
-    End Sub
-
     Private Sub Tick(sender As Object, e As EventArgs) Handles _tmr.Tick
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Modal OrElse Not f.Visible OrElse _dialogs.Contains(f) Then Continue For

@@ -8,6 +8,10 @@ Public Module TestServer
     Public Sub EnsureStarted()
         If _started Then Return
         CatalogServer.Server.Start(18080, AppDomain.CurrentDomain.BaseDirectory)
+        ' On Mono the test host gives My.Settings no applicationSettings: the server URLs of App.config are set here.
+        Dim settings = CType(GetType(Utility).Assembly.GetType("EPCLite.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+        settings("RootUrl") = "http://127.0.0.1:18080/"
+        settings("AppServerUrl") = "http://127.0.0.1:18080/AppServer02/EpcLite2.ashx"
         _started = True
     End Sub
 
