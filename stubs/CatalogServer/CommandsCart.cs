@@ -158,7 +158,11 @@ namespace CatalogServer
 		/// <summary>The order's lines as item rows, with the ordered Qty, the order's NetPrice and LineValue.</summary>
 		public static object cat_GetOrderLines (Call c)
 		{
-			var lines = Rows ("OrderLines").Where (l => l ["OrderId"].Equals (Order (c, Int (c.Arg (0))) ["OrderId"])).ToList ();
+			int id = Int (c.Arg (0));
+			// An id that matches no order (0 when the program's list has no focused row) has no lines.
+			var lines = Rows ("Orders").Any (o => (int)o ["OrderId"] == id)
+				? Rows ("OrderLines").Where (l => l ["OrderId"].Equals (Order (c, id) ["OrderId"])).ToList ()
+				: new List<DataRow> ();
 			var t = ItemTable (c, lines.Select (l => (string)l ["ItemCode"]));
 			t.TableName = "OrderLines";
 			t.Columns.Add ("Qty", typeof(int));

@@ -257,6 +257,15 @@ Public Class CartOrderTests
             Pump(Function() CType(Member(history, "gvwDetail"), GridView).DataRowCount = 1)
             Click(history, "btnPrint")
             Assert.Equal("Print preview", ans.Texts.Last())
+
+            ' A filter that matches no order: the lines of the order shown before go, with no error.
+            ans.Texts.Clear()
+            Member(history, "txtCustomerFilter").EditValue = "ZZZ"
+            Assert.Equal(0, master.DataRowCount)
+            Pump(Function() CType(Member(history, "gvwDetail"), GridView).DataRowCount = 0, 3)
+            Pump(Function() False, 1)
+            Assert.Equal(0, CType(Member(history, "gvwDetail"), GridView).DataRowCount)
+            Assert.Empty(ans.Texts)
         End Using
     End Sub
 
