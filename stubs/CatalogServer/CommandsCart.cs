@@ -159,10 +159,11 @@ namespace CatalogServer
 		public static object cat_GetOrderLines (Call c)
 		{
 			int id = Int (c.Arg (0));
-			// An id that matches no order (0 when the program's list has no focused row) has no lines.
-			var lines = Rows ("Orders").Any (o => (int)o ["OrderId"] == id)
-				? Rows ("OrderLines").Where (l => l ["OrderId"].Equals (Order (c, id) ["OrderId"])).ToList ()
-				: new List<DataRow> ();
+			// An id that matches no order (0 when the program's list has no focused row) has no lines;
+			// Order refuses another customer's order.
+			if (Rows ("Orders").Any (o => (int)o ["OrderId"] == id))
+				Order (c, id);
+			var lines = Rows ("OrderLines").Where (l => (int)l ["OrderId"] == id).ToList ();
 			var t = ItemTable (c, lines.Select (l => (string)l ["ItemCode"]));
 			t.TableName = "OrderLines";
 			t.Columns.Add ("Qty", typeof(int));
