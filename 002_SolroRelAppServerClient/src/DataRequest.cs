@@ -228,7 +228,7 @@ namespace SolroRel.AppServer.Client
 
 		public DataTable GetData ()
 		{
-			if (this.Data.Length == 0)
+			if (this.Data == null || this.Data.Length == 0)
 				return null;
 
 			DataTable table = new DataTable ();
@@ -313,7 +313,7 @@ namespace SolroRel.AppServer.Client
 				using (MD5CryptoServiceProvider md5Hasher = new MD5CryptoServiceProvider()) {
 					foreach (DataRequest req in reqArray) {
 						// write request hash to the stream						
-						ms.Write (req.GenerateDigest (salt).ToByteArray (), 1, 16);
+						ms.Write (req.GenerateDigest (salt).ToByteArray (), 0, 16);
 					}
 					ms.Position = 0;
 					byte[] hash = md5Hasher.ComputeHash (ms);
