@@ -95,7 +95,7 @@ namespace SolroRel.AppServer.Client
 					if (File.Exists (fileNames [i])) {
 						requestObject.Files [i].FileData = File.ReadAllBytes (fileNames [i]);
 					} else {
-						requestObject.Files [i].FileData = new byte[0];
+						throw new FileNotFoundException ("Local file not found.", fileNames [i]);
 					}
 				}
 			}
