@@ -117,6 +117,7 @@ namespace SolroRel.AppServer.Client
 		{
 			RemoteFileSystemRequest req = new RemoteFileSystemRequest();
 			req.Action = RemoteFileSystemAction.GetFolder;
+			req.RootFolder = parentFolder;
 			return ExecuteRequest(req).RemoteFolderInfo;
 		}
 
@@ -476,15 +477,29 @@ namespace SolroRel.AppServer.Client
         public static int ReadInt(Stream inputStream)
         {
             byte[] intBytes = new byte[4];
-            inputStream.Read(intBytes, 0, intBytes.Length);
+            ReadFully(inputStream, intBytes);
             return BitConverter.ToInt32(intBytes, 0);
+        }
+
+        private static void ReadFully(Stream inputStream, byte[] buffer)
+        {
+            int total = 0;
+            while(total < buffer.Length)
+            {
+                int n = inputStream.Read(buffer, total, buffer.Length - total);
+                if(n <= 0)
+                {
+                    break;
+                }
+                total += n;
+            }
         }
 
         public static string ReadString(Stream inputStream)
         {
             int strLen = ReadInt(inputStream);
             byte[] bytes = new byte[strLen];
-            inputStream.Read(bytes, 0, bytes.Length);
+            ReadFully(inputStream, bytes);
             return enc.GetString(bytes);
         }
 
