@@ -1,6 +1,7 @@
-// Stand-in for the distributor's AppServer (AppServer02/EpcLite2.ashx), the server side of 002's
-// DataRequestProxy: a protobuf DataRequest by GET ?q= or gzipped POST; the reply is the StreamHelper
-// DataSet, gzipped and AES-encrypted with the key derived from the zg-request-id header.
+// Stand-in for the distributor's AppServer (AppServer02/EpcLite2.ashx), the server side of
+// SolroRel.AppServer.Client's DataRequestProxy: a protobuf DataRequest by GET ?q= or gzipped POST;
+// the reply is the StreamHelper DataSet, gzipped and AES-encrypted with the key derived from the
+// zg-request-id header.
 using System;
 using System.IO;
 using System.IO.Compression;

@@ -1,5 +1,6 @@
-' The AppServer job rests on 002's request encodings: a DataRequest travels as a URL token (GET)
-' or as gzipped protobuf (POST), its DataTable as ProtoBuf.Data, and its digest signs the values.
+' The AppServer job rests on SolroRel.AppServer.Client's request encodings: a DataRequest travels
+' as a URL token (GET) or as gzipped protobuf (POST), its DataTable as ProtoBuf.Data, and its
+' digest signs the values.
 Public Class AppServerRequestTests
 
     Private Shared Function NewRequest() As DataRequest
