@@ -36,7 +36,7 @@ Public Class pnlItemList
 
         Utility.SetUpItemGrid(gvw, _listName)
         gvw.OptionsSelection.MultiSelectMode = GridMultiSelectMode.RowSelect
-        gvw.OptionsSelection.MultiSelect = True '#397 Multiselect grid
+        gvw.OptionsSelection.MultiSelect = True ' Multiselect grid
 
         Root.Translator.TranslateGridControl(gvw)
         FillGroups()
