@@ -1048,7 +1048,7 @@ Public Class ServiceWrapper
 
         ' Returns the local cached path when present, otherwise the URL built with {0} as the
         ' image GUID and {1} as the remote storage name.
-        Return String.Format(Root.Settings.GetSetting("ImageUrlFormat"), CObj(imageGuid), Me.RemoteStorage)
+        Return String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid, Me.RemoteStorage)
     End Function
 
 #Region "IMAGE DOWNLOADING"
@@ -1096,7 +1096,7 @@ Public Class ServiceWrapper
         End If
 
 
-        Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), CObj(imageGuid))
+        Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid)
 
         Try
             Dim b() As Byte

@@ -211,7 +211,7 @@ Partial Public Class ctlGenericGrid
         If _showNumberingIdicator Then
             ' The width grows with the digit count. For example, 250 rows is 3 digits, so 20 + 3 *
             ' 8 = 44 px.
-            Me.gvw.IndicatorWidth = 20 + rowCount.ToString().Count() * 8
+            Me.gvw.IndicatorWidth = 20 + rowCount.Length * 8
         End If
     End Sub
 

@@ -58,7 +58,7 @@ Public Class pnlItemAltEdit
     ''' </summary>
     Private Sub SaveRow(row As DataRow, delete As Boolean)
         Dim pars As New List(Of Object)
-        pars.Add(CBool(delete))
+        pars.Add(delete)
         pars.Add(row("aa"))
         pars.Add(row("ItemCode"))
         For Each fld In EditableFields
