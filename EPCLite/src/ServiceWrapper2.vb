@@ -52,7 +52,6 @@ Public Class ServiceWrapper2
         Try
             Return dProxy.GetDataSet(req, verb)
         Catch ex As Exception
-            Dim msg = ex.Message
             Throw ex
         End Try
     End Function

@@ -64,10 +64,8 @@ Public Class ctlItemDetails
         ' they already created.
         If Not _panelsInitialized Then
             lstPanels.Items.Clear()
-            Dim shortcuts As New List(Of PanelShortcut)
             For Each itm In Root.Settings.GetList("VisibleItemPanels")
                 Dim shortcut As New PanelShortcut(itm)
-                shortcuts.Add(shortcut)
                 lstPanels.Items.Add(shortcut)
             Next
             _panelsInitialized = True

@@ -129,7 +129,6 @@ Public Class pnlAdminBulkUpload
         Next
 
         Dim rowValues As DataRow
-        Dim st As String
         Dim cellVals As String()
         Dim imported As Integer
         Dim cell As String
@@ -216,9 +215,6 @@ Public Class pnlAdminBulkUpload
             End If
         Next
         dt.WriteXml(New IO.StringWriter(sb))
-        Dim pars As New Dictionary(Of String, Object)
-        pars.Add("action", "set_data")
-        pars.Add("data", sb.ToString())
 
         Dim storProc As String = "bu_" & _inf.EntityName
         Dim dst As DataSet = Root.DataService.GetData(_inf.Storage, storProc,

@@ -248,7 +248,6 @@ Public Class pnlAdminCustomSpecialPrice
     Private Sub gvw_EditFormPrepared(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.EditFormPreparedEventArgs)
         For Each s As String In GetKeyCols()
             Try
-                Dim row As DataRow = gvw.GetDataRow(e.RowHandle)
                 ' Key fields can only be typed for a new row. A missing editor for a key column is
                 ' silently ignored.
                 CType(e.BindableControls(s), DevExpress.XtraEditors.BaseEdit).Properties.ReadOnly = Not gvw.IsNewItemRow(e.RowHandle)

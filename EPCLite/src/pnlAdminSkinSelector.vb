@@ -47,7 +47,6 @@ Public Class pnlAdminSkinSelector
         If populatingSkins Then
             Return
         End If
-        Dim x = lbSkins.SelectedValue.ToString
         ' Changing the default look and feel restyles every control that follows it, immediately
         ' and without a confirm step.
         UserLookAndFeel.Default.SkinName = lbSkins.SelectedValue.ToString

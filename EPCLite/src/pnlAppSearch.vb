@@ -99,8 +99,6 @@ Public Class pnlAppSearch
 
     Public Sub CheckHighContrastMode() Implements IMainPanel.CheckHighContrastMode
         Utility.SetupHighContrast(Me)
-        Dim fnt = Utility.NormalFont
-        If Root.HighContrastMode Then fnt = Utility.HighContrastFont
     End Sub
 
     Public Sub InitControlsInternal()

@@ -156,10 +156,6 @@ Public Class pnlCars_AppSearch
 
     Public Sub CheckHighContrastMode() Implements IUserControlCustomFont.CheckHighContrastMode
         Utility.SetupHighContrast(Me)
-        Dim face = Utility.NormalFont
-        If Root.HighContrastMode Then
-            face = Utility.HighContrastFont
-        End If
     End Sub
 
     Public Sub InitControlsInternal()

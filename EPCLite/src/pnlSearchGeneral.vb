@@ -58,8 +58,6 @@ Public Class pnlSearchGeneral
 
         For Each item As LayoutItem In LayoutControlGroup1.Items
             If TypeOf item Is LayoutControlItem Then
-                Dim lcItem As LayoutControlItem = CType(item, LayoutControlItem)
-                Dim ctlItem As Control = lcItem.Control
                 '=== fix any stretched combos
                 item.AppearanceItemCaption.Font = ControlFont
             End If
