@@ -87,9 +87,9 @@ Public Class BoPanel
             End If
 
             For Each col As GridColumn In gvw.Columns
-                Dim ex As Boolean = _inf.UpdatableFields.Contains(col.FieldName)
-                col.OptionsColumn.AllowEdit = ex
-                col.OptionsColumn.ReadOnly = Not ex
+                Dim isUpdatable As Boolean = _inf.UpdatableFields.Contains(col.FieldName)
+                col.OptionsColumn.AllowEdit = isUpdatable
+                col.OptionsColumn.ReadOnly = Not isUpdatable
             Next
             _firstDataLoad = False
         End If

@@ -5,11 +5,11 @@ Module MyExtensions
     ''' </summary>
     <Runtime.CompilerServices.Extension()>
     Public Function FormatDataRow(ByVal aString As String, ByVal row As DataRow) As String
-        Dim _sx As String = aString
+        Dim fmt As String = aString
         For i As Integer = 0 To row.Table.Columns.Count - 1
-            _sx = _sx.Replace("[" + row.Table.Columns(i).ColumnName + "]", i.ToString)
+            fmt = fmt.Replace("[" + row.Table.Columns(i).ColumnName + "]", i.ToString)
         Next
-        Return String.Format(_sx, row.ItemArray)
+        Return String.Format(fmt, row.ItemArray)
     End Function
 
     ''' <summary>

@@ -43,10 +43,10 @@ Public Class SplashScreen
         Dim c As Color = bmap.GetPixel(lblProgress.Location.X, lblProgress.Location.Y)
         ' Weighted brightness of that pixel. For example, grey (128,128,128) gives 128, above 127,
         ' so text turns black with a white shadow.
-        Dim g As Double = c.R * 0.3 + c.G * 0.59 + c.B * 0.11
+        Dim brightness As Double = c.R * 0.3 + c.G * 0.59 + c.B * 0.11
         fontForeColor = Color.White
         fontShadowColor = Color.Black
-        If g > 127 Then
+        If brightness > 127 Then
             Me.fontForeColor = Color.Black
             Me.fontShadowColor = Color.White
         End If

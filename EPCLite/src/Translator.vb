@@ -22,19 +22,19 @@ Public Class Translator
         Dim vals As String() = data.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         For Each val As String In vals
             If Not val.StartsWith(";") Then
-                Dim dt As String() = val.Split(New String() {vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                If dt.Length >= 2 Then
-                    dt(1) = dt(1).Replace("{CrLf}", Environment.NewLine)
-                    If dt.Length > 2 Then
-                        Dim roleCodes As String() = dt(2).Split(New String() {"\"}, StringSplitOptions.RemoveEmptyEntries)
+                Dim fields As String() = val.Split(New String() {vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If fields.Length >= 2 Then
+                    fields(1) = fields(1).Replace("{CrLf}", Environment.NewLine)
+                    If fields.Length > 2 Then
+                        Dim roleCodes As String() = fields(2).Split(New String() {"\"}, StringSplitOptions.RemoveEmptyEntries)
                         ' A role field with no codes in it, such as "\\", makes the entry apply to
                         ' every user.
                         If roleCodes.Length = 0 OrElse Root.DataService.IsInAnyRole(roleCodes) Then
                             ' On duplicate keys the last line read wins.
-                            _dict(dt(0).ToLowerInvariant()) = dt(1)
+                            _dict(fields(0).ToLowerInvariant()) = fields(1)
                         End If
                     Else
-                        _dict(dt(0).ToLowerInvariant()) = dt(1)
+                        _dict(fields(0).ToLowerInvariant()) = fields(1)
                     End If
                 End If
             End If

@@ -85,8 +85,8 @@ Public Class Utility
         'Gestione Language
         For Each m As Match In RegLang.Matches(htmlFormat)
             Dim sourceString = m.Value
-            Dim targetString = m.Groups("LangKey").Value
-            Dim translatedString = Root.Translator.TryGetString(targetString, targetString)
+            Dim langKey = m.Groups("LangKey").Value
+            Dim translatedString = Root.Translator.TryGetString(langKey, langKey)
             ' The whole "lang:Key" token is replaced everywhere with its translation. When no
             ' translation exists, the key itself is used.
             htmlFormat = Regex.Replace(htmlFormat, $"\b{sourceString}\b", translatedString)
@@ -579,13 +579,13 @@ Public Class Utility
         editor.Properties.Buttons.Add(New DevExpress.XtraEditors.Controls.EditorButton)
         Dim pos = editor.Properties.Buttons.Count - 1
         editor.Properties.Buttons(pos).Tag = "delete"
-        Dim right16 = Utility.GetResImage("delete16")
-        If right16 Is Nothing Then
+        Dim deleteImage = Utility.GetResImage("delete16")
+        If deleteImage Is Nothing Then
             editor.Properties.Buttons(pos).Kind = DevExpress.XtraEditors.Controls.ButtonPredefines.Right
             Exit Sub
         End If
         editor.Properties.Buttons(pos).Kind = DevExpress.XtraEditors.Controls.ButtonPredefines.Glyph
-        editor.Properties.Buttons(pos).Image = right16
+        editor.Properties.Buttons(pos).Image = deleteImage
     End Sub
     Public Shared Function CreateItemCodeRepEdit() As RepositoryItemButtonEdit
         Dim editor As New RepositoryItemButtonEdit()
@@ -932,14 +932,14 @@ Public Class Utility
     ''' <param name="lc"></param>
     ''' <param name="data"></param>
     Public Shared Sub InitLookup(lc As LookUpEdit, data As DataTable)
-        Dim searchColumn As Integer = 0
+        Dim valueColumn As Integer = 0
         Dim displayColumn As Integer = 1
         ' A single-column table uses that column as both value and display.
         If data.Columns.Count = 1 Then
             displayColumn = 0
         End If
         lc.Properties.Columns.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo(data.Columns(displayColumn).ColumnName))
-        lc.Properties.ValueMember = data.Columns(searchColumn).ColumnName
+        lc.Properties.ValueMember = data.Columns(valueColumn).ColumnName
         lc.Properties.DisplayMember = data.Columns(displayColumn).ColumnName
         lc.Properties.AutoSearchColumnIndex = displayColumn
         lc.Properties.SearchMode = DevExpress.XtraEditors.Controls.SearchMode.OnlyInPopup
@@ -1060,8 +1060,8 @@ Public Class Utility
             ' The table must belong to a DataSet with a relation named "Detail".
             Dim rows As DataRow() = row.GetChildRows("Detail")
             If Not rows Is Nothing AndAlso rows.Count <> 0 Then
-                For Each kk In row.GetChildRows("Detail")
-                    text += kk("Value").ToString
+                For Each detailRow In row.GetChildRows("Detail")
+                    text += detailRow("Value").ToString
                     text += "<br>"
                 Next
                 info = New ToolTipControlInfo(rh, text)

@@ -187,7 +187,7 @@ Public Class boGrid
                 End If
             Next
             If rowlist.Count > 1 Then
-                ExecuteActionOnFocusedRows(ca)
+                ExecuteActionOnSelectedRows(ca)
 
                 Return
             End If
@@ -238,7 +238,7 @@ Public Class boGrid
             End If
         End Try
     End Sub
-    Private Sub ExecuteActionOnFocusedRows(action As CustomAction)
+    Private Sub ExecuteActionOnSelectedRows(action As CustomAction)
         If action.UseFocusedRowAsArgs Then
             Dim selRows() As Integer = GridView1.GetSelectedRows
             If selRows.Count = 0 Then Return

@@ -60,16 +60,16 @@ Public Class dlgUnhandledException
   Private Sub LogException(ByVal theException As System.Exception)
     'we gotta make the error an object here because the proc we're calling
     'expects objects
-    Dim ex As New ExcepstionDto(theException)
+    Dim dto As New ExceptionDto(theException)
     ' The arguments are positional, so this order must match the parameters of
     ' cat_ExceptionLog_Write.
     Dim args As New List(Of Object)
-    args.Add(ex.Source)
-    args.Add(ex.Message)
-    args.Add(ex.StackTrace)
-    args.Add(ex.Data)
-    args.Add(ex.TargetSite)
-    args.Add(ex.SerializedException)
+    args.Add(dto.Source)
+    args.Add(dto.Message)
+    args.Add(dto.StackTrace)
+    args.Add(dto.Data)
+    args.Add(dto.TargetSite)
+    args.Add(dto.SerializedException)
     Root.DataService.Execute("cat_ExceptionLog_Write", args.ToArray)
   End Sub
 
@@ -78,7 +78,7 @@ Public Class dlgUnhandledException
   ''' Flattens the exception to strings for logging; any part that fails to serialize stays Nothing
   ''' instead of aborting the log.
   ''' </summary>
-  Private Class ExcepstionDto
+  Private Class ExceptionDto
     Public Source As String
     Public StackTrace As String
     Public Message As String

@@ -59,7 +59,7 @@ Public Class frmSettings
         Next
     End Sub
 
-    Private Sub TextEdit1_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtCustomerCode.ButtonClick
+    Private Sub txtCustomerCode_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtCustomerCode.ButtonClick
         Dim f As New dlgActivate
         f.ShowDialog()
         Dim activationCode As String = f.ActivationCode

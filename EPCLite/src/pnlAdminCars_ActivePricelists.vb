@@ -69,17 +69,17 @@ Public Class pnlAdminCars_ActivePricelists
         ' Expects Id and IsActive columns from cars_ActivePricelist_GetRows. A null value in
         ' either makes these conversions throw.
         Dim activePricelistId As Integer = CInt(dr("Id"))
-        Dim isOpen As Boolean = CBool(dr("IsActive"))
-        Dim newIsOpen As Boolean = Not isOpen
+        Dim isActive As Boolean = CBool(dr("IsActive"))
+        Dim newIsActive As Boolean = Not isActive
 
         Dim proc As String = "cars_ActivePricelist_Set"
-        Dim args As Object() = {activePricelistId, newIsOpen}
+        Dim args As Object() = {activePricelistId, newIsActive}
         
         Try
             Root.DataService.Execute(proc, args)
             ' Reached only if Execute returned without error, so a failed call leaves the row
             ' showing its old value.
-            dr("IsActive") = newIsOpen
+            dr("IsActive") = newIsActive
             dr.AcceptChanges()
         Catch ex As Exception
         End Try

@@ -501,17 +501,17 @@ Public Class pnlCars_AppSearch
             Return
         End If
 
-        Dim dataRowSelected As DataRow = gvwMatches.GetDataRow(e.RowHandle1)
-        Dim dataRow As DataRow = gvwMatches.GetDataRow(e.RowHandle2)
+        Dim row1 As DataRow = gvwMatches.GetDataRow(e.RowHandle1)
+        Dim row2 As DataRow = gvwMatches.GetDataRow(e.RowHandle2)
         Dim value1 As String = ""
         Dim value2 As String = ""
 
-        If Not dataRowSelected Is Nothing Then
-            value1 = dataRowSelected(_mergeKeyField).ToString()
+        If Not row1 Is Nothing Then
+            value1 = row1(_mergeKeyField).ToString()
         End If
 
-        If Not dataRow Is Nothing Then
-            value2 = dataRow(_mergeKeyField).ToString()
+        If Not row2 Is Nothing Then
+            value2 = row2(_mergeKeyField).ToString()
         End If
 
 

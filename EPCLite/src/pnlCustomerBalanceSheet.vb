@@ -218,10 +218,10 @@ Public Class pnlCustomerBalanceSheet
 
 	Private Sub FillDetail()
 		Dim row = gvwMaster.GetFocusedDataRow
-		Dim dc As String = row.Item("DocumentId").ToString
+		Dim documentId As String = row.Item("DocumentId").ToString
 
 		' Rows without a DocumentId, or with HasLines false, leave the current view unchanged.
-		If String.IsNullOrEmpty(dc) OrElse Not CType(row.Item("HasLines"), Boolean) Then
+		If String.IsNullOrEmpty(documentId) OrElse Not CType(row.Item("HasLines"), Boolean) Then
 			Return
 		End If
 
@@ -229,7 +229,7 @@ Public Class pnlCustomerBalanceSheet
 
 		Dim ds As System.Data.DataSet
 		Try
-			ds = Root.DataService.GetRemoteData(qry, dc)
+			ds = Root.DataService.GetRemoteData(qry, documentId)
 		Catch ex As Exception
 			Utility.ShowError(ex.Message)
 			Return

@@ -126,7 +126,7 @@ Public Class pnlShoppingCart
         FillGrid()
     End Sub
 
-    Private Sub BarButtonItem1_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnClear.ItemClick
+    Private Sub btnClear_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnClear.ItemClick
         ' RowCount is tested as a Boolean, so zero rows means there is nothing to clear.
         If grd.DataSource IsNot Nothing AndAlso gvw.RowCount Then
             Try
@@ -137,15 +137,15 @@ Public Class pnlShoppingCart
         End If
     End Sub
 
-    Private Sub BarButtonItem3_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnRefresh.ItemClick
+    Private Sub btnRefresh_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnRefresh.ItemClick
         FillGrid()
     End Sub
 
-    Private Sub BarButtonItem4_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnPrint.ItemClick
+    Private Sub btnPrint_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnPrint.ItemClick
         gvw.ShowRibbonPrintPreview()
     End Sub
 
-    Private Sub grdMatches_DoubleClick(sender As Object, e As EventArgs) Handles grd.DoubleClick
+    Private Sub grd_DoubleClick(sender As Object, e As EventArgs) Handles grd.DoubleClick
         If Not gvw.IsDataRow(gvw.FocusedRowHandle) Then Return
         Dim r = gvw.GetFocusedDataRow()
         If r Is Nothing Then Return

@@ -290,11 +290,11 @@ Public Class pnlShoppingCart2
 
     End Sub
 
-    Private Sub BarButtonItem3_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnRefresh.ItemClick
+    Private Sub btnRefresh_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnRefresh.ItemClick
         FillGrid()
     End Sub
 
-    Private Sub BarButtonItem4_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrint.ItemClick
+    Private Sub btnPrint_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrint.ItemClick
         gvw.ShowRibbonPrintPreview()
     End Sub
 
