@@ -428,14 +428,14 @@ namespace SolroRel.AppServer.Client
 
 		public string ToQueryStringValue()
 		{
-			byte[] resStream = null;
+			byte[] data = null;
 			using(MemoryStream ms = new MemoryStream())
 			{
 				Serializer.Serialize<RemoteFileSystemRequest>(ms, this);
-				resStream = ms.ToArray();
+				data = ms.ToArray();
 			}
 
-			return HttpServerUtility.UrlTokenEncode(resStream);
+			return HttpServerUtility.UrlTokenEncode(data);
 		}
 
 		public static RemoteFileSystemRequest FromQueryStringValue(string queryStringValue)
