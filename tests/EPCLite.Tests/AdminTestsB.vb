@@ -204,7 +204,7 @@ Public Class AdminTestsB
         Assert.Null(Row(grid, "ItemCode", "XX-9999"))
         ' The seeded price goes back.
         paste({"ItemCode" & vbTab & "RetailPrice", "BP-1001" & vbTab & price.ToString()})
-        msg = Answer(DialogResult.OK)
+        Answer(DialogResult.OK)
         Raise(pnl, "btnUpload_ItemClick")
         Assert.Equal(price, Row(grid, "ItemCode", "BP-1001")("RetailPrice"))
     End Sub

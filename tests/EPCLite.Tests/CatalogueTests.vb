@@ -12,24 +12,24 @@ Public Class CatalogueTests
     Implements IDisposable
 
     Private ReadOnly _main As mainForm
-    Private ReadOnly _answer As New Timer With {.Interval = 50}
+    Private ReadOnly _tmr As New Timer With {.Interval = 50}
     ''' <summary>Answers the next modal form (True when it did).</summary>
     Private _handler As Func(Of Form, Boolean) = Function(f) False
 
     Public Sub New()
         StartAsCustomer()
-        AddHandler _answer.Tick, Sub()
+        AddHandler _tmr.Tick, Sub()
                                      Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
                                      If f IsNot Nothing AndAlso _handler(f) Then _handler = Function(x) False
                                  End Sub
-        _answer.Start()
+        _tmr.Start()
         _main = New mainForm()
         _main.Show()
         Pump(Function() Root.MainForm Is _main)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        _answer.Dispose()
+        _tmr.Dispose()
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is frmItemDetail).ToList()
             f.Dispose()
         Next

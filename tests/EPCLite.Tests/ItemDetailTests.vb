@@ -90,12 +90,12 @@ Public Class ItemDetailTests
         Return Find(Of GridControl)(panel, name)
     End Function
 
-    Private Shared Function Rows(grid As GridControl) As DataTable
+    Private Shared Function Table(grid As GridControl) As DataTable
         Return CType(grid.DataSource, DataTable)
     End Function
 
     Private Shared Function Column(grid As GridControl, name As String) As String()
-        Return Rows(grid).Rows.Cast(Of DataRow).Select(Function(r) r(name).ToString).ToArray()
+        Return Table(grid).Rows.Cast(Of DataRow).Select(Function(r) r(name).ToString).ToArray()
     End Function
 
     Private Shared Function Makes(apps As Control) As String()
@@ -148,7 +148,7 @@ Public Class ItemDetailTests
         Assert.Equal({"FX 4410", "BK-88120"}, Column(Grid(ShowTab(frm, 2)), "RefNo"))
 
         Dim specs = ShowTab(frm, 3)
-        Assert.Equal(4, Rows(Grid(specs)).Rows.Count)
+        Assert.Equal(4, Table(Grid(specs)).Rows.Count)
         Assert.Contains("Width", Column(Grid(specs), "SpecLine")(0))
         Assert.Equal(SplitPanelVisibility.Both, Find(Of SplitContainerControl)(specs, "SplitContainerControl1").PanelVisibility)
 
@@ -164,9 +164,9 @@ Public Class ItemDetailTests
         ' An item without cross references or specifications shows empty tabs and no drawing.
         frm = New frmItemDetail()
         frm.ShowItem("BD-2002", False)
-        Assert.Empty(Rows(Grid(ShowTab(frm, 2))).Rows)
+        Assert.Empty(Table(Grid(ShowTab(frm, 2))).Rows)
         specs = ShowTab(frm, 3)
-        Assert.Empty(Rows(Grid(specs)).Rows)
+        Assert.Empty(Table(Grid(specs)).Rows)
         Assert.Equal(SplitPanelVisibility.Panel1, Find(Of SplitContainerControl)(specs, "SplitContainerControl1").PanelVisibility)
         frm.Close()
     End Sub
@@ -209,7 +209,7 @@ Public Class ItemDetailTests
 
         ' A line edited in the editor is read back by the tab.
         specs = ShowTab(target, 3)
-        Assert.Equal(2, Rows(Grid(specs)).Rows.Count)
+        Assert.Equal(2, Table(Grid(specs)).Rows.Count)
         InEditor(Of dlgItemSpecs)(Sub(gvw)
                                       gvw.FocusedRowHandle = 1
                                       gvw.SetRowCellValue(1, "SpecLine", "<b>Cold cranking:</b> 560 A")
@@ -221,12 +221,12 @@ Public Class ItemDetailTests
         ' Delete all: a No to the warning keeps them, a Yes deletes them.
         Answer(DialogResult.No)
         Click(specs, "btnDeleteAll_ItemClick")
-        Assert.Equal(2, Rows(Grid(specs)).Rows.Count)
+        Assert.Equal(2, Table(Grid(specs)).Rows.Count)
         Answer(DialogResult.Yes)
         info = Answer(DialogResult.OK)
         Click(specs, "btnDeleteAll_ItemClick")
         Assert.Contains("2 specifications deleted from SP-4102", info())
-        Assert.Empty(Rows(Grid(specs)).Rows)
+        Assert.Empty(Table(Grid(specs)).Rows)
         target.Close()
     End Sub
 
@@ -332,7 +332,7 @@ Public Class ItemDetailTests
         gvw.UpdateCurrentRow()
         Dim saved = Root.DataService.GetData("admin_ItemCustomAlt_Get", "SP-4102").Tables(0)
         Assert.Equal({"SP-4101", "BT-5001"}, saved.Rows.Cast(Of DataRow).Select(Function(r) r("AltItemCode").ToString))
-        Assert.Equal("Battery 12 V 60 Ah 540 A", Rows(Grid(altEdit, "grd")).Rows(1)("AltItemDescription"))
+        Assert.Equal("Battery 12 V 60 Ah 540 A", Table(Grid(altEdit, "grd")).Rows(1)("AltItemDescription"))
         gvw.FocusedRowHandle = 1
         DeleteFocusedRow(Grid(altEdit, "grd"))
         Assert.Equal(1, Root.DataService.GetData("admin_ItemCustomAlt_Get", "SP-4102").Tables(0).Rows.Count)
