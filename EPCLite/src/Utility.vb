@@ -1060,7 +1060,7 @@ Public Class Utility
             ' The table must belong to a DataSet with a relation named "Detail".
             Dim rows As DataRow() = row.GetChildRows("Detail")
             If Not rows Is Nothing AndAlso rows.Count <> 0 Then
-                For Each detailRow In row.GetChildRows("Detail")
+                For Each detailRow In rows
                     text += detailRow("Value").ToString
                     text += "<br>"
                 Next
