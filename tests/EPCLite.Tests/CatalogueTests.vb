@@ -19,9 +19,9 @@ Public Class CatalogueTests
     Public Sub New()
         StartAsCustomer()
         AddHandler _tmr.Tick, Sub()
-                                     Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
-                                     If f IsNot Nothing AndAlso _handler(f) Then _handler = Function(x) False
-                                 End Sub
+                                  Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+                                  If f IsNot Nothing AndAlso _handler(f) Then _handler = Function(x) False
+                              End Sub
         _tmr.Start()
         _main = New mainForm()
         _main.Show()
