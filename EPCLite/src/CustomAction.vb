@@ -25,9 +25,11 @@ Public Class CustomAction
     ''' </summary>
     Public Function Execute() As CustomActionResult
         Dim args As New List(Of Object)
-        For Each v In Me.Args
-            args.Add(v)
-        Next
+        If Me.Args IsNot Nothing Then
+            For Each v In Me.Args
+                args.Add(v)
+            Next
+        End If
         Try
             Dim result = Root.DataService.GetData(Me.Storage, Me.Command, args.ToArray)
             Dim tb = result.Tables(0)
