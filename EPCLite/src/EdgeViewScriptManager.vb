@@ -72,6 +72,7 @@ Public Class EdgeViewScriptManager
             Try
                 System.Diagnostics.Process.Start(target.AbsoluteUri)
             Catch ex As Exception
+                Utility.ShowError(ex.Message)
             End Try
         End If
     End Sub
