@@ -119,23 +119,25 @@ Public Class Root
         Const BUFFER_SIZE As Integer = 4096
         NotifySplash("downloading new version ( {0:n0} KB received )", 0)
         Dim request As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(New Uri(url))
-        Dim response As System.Net.HttpWebResponse = request.GetResponse()
+        Using response As System.Net.HttpWebResponse = request.GetResponse()
 
-        Dim responseStream As IO.Stream = response.GetResponseStream
-        Using localFileStream As New IO.FileStream(localPath, IO.FileMode.Create)
-            Dim buffer As Byte() = New Byte(BUFFER_SIZE - 1) {}
-            Dim bytesRead As Int32 = responseStream.Read(buffer, 0, buffer.Length)
-            Dim totalBytesRead As Int32 = 0
-            While bytesRead > 0
-                localFileStream.Write(buffer, 0, bytesRead)
-                bytesRead = responseStream.Read(buffer, 0, buffer.Length)
-                totalBytesRead += bytesRead
-                NotifySplash("downloading new version  ( {0:#,###} KB received )", totalBytesRead \ 1024)
-            End While
+            Using responseStream As IO.Stream = response.GetResponseStream
+                Using localFileStream As New IO.FileStream(localPath, IO.FileMode.Create)
+                    Dim buffer As Byte() = New Byte(BUFFER_SIZE - 1) {}
+                    Dim bytesRead As Int32 = responseStream.Read(buffer, 0, buffer.Length)
+                    Dim totalBytesRead As Int32 = 0
+                    While bytesRead > 0
+                        localFileStream.Write(buffer, 0, bytesRead)
+                        totalBytesRead += bytesRead
+                        bytesRead = responseStream.Read(buffer, 0, buffer.Length)
+                        NotifySplash("downloading new version  ( {0:#,###} KB received )", totalBytesRead \ 1024)
+                    End While
+                End Using
+                NotifySplash("New version downloaded.")
+                responseStream.Close()
+                response.Close()
+            End Using
         End Using
-        NotifySplash("New version downloaded.")
-        responseStream.Close()
-        response.Close()
         Return True
     End Function
 
