@@ -97,10 +97,13 @@ Public Class ServiceWrapper2
         ' Images over 100000 bytes are fitted into 1200x900 and re-encoded. Smaller ones are sent
         ' unchanged.
         If imageBytes.Length > 100000 Then
-            Dim img As Drawing.Image
-            img = Drawing.Image.FromStream(New IO.MemoryStream(imageBytes))
-            img = PicsController.GetResizedImage(img, New Size(1200, 900))
-            b = PicsController.ImageToBytes(img)
+            Using ms As New IO.MemoryStream(imageBytes)
+                Using img As Drawing.Image = Drawing.Image.FromStream(ms)
+                    Using resized As Drawing.Image = PicsController.GetResizedImage(img, New Size(1200, 900))
+                        b = PicsController.ImageToBytes(resized)
+                    End Using
+                End Using
+            End Using
         Else
             b = imageBytes
         End If
