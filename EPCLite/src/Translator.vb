@@ -124,7 +124,7 @@ Public Class Translator
     End Sub
 
     Private Function IsTranslatableControl(ctl As Control) As Boolean
-        If String.IsNullOrEmpty(ctl.Name) Then
+        If String.IsNullOrEmpty(ctl.Name) OrElse ctl.Name.Length < 3 Then
             Return False
         End If
         ' The prefix check is case-sensitive and expects names of at least three characters.
@@ -179,7 +179,7 @@ Public Class Translator
 
     Public Sub TranslateLayoutControl(ctl As DevExpress.XtraLayout.LayoutControl)
         For Each itm As DevExpress.XtraLayout.BaseLayoutItem In ctl.Items
-            If Not String.IsNullOrEmpty(itm.Name) AndAlso itm.Name.Substring(0, 3) = "itm" Then
+            If Not String.IsNullOrEmpty(itm.Name) AndAlso itm.Name.StartsWith("itm") Then
                 Try
                     ' Layout item "itmName" reads the entry of label "lblName" and falls back to
                     ' "Name".
@@ -232,7 +232,7 @@ Public Class Translator
             Dim entryValue As String = Root.Translator.TryGetString(entryCode, entryCode)
             ' All occurrences are replaced at once, so a repeated tag finds nothing left on later
             ' passes.
-            res = Regex.Replace(res, "\b" & definition & "\b", entryValue)
+            res = Regex.Replace(res, "\b" & Regex.Escape(definition) & "\b", entryValue.Replace("$", "$$"))
         Next
 
         Return res
