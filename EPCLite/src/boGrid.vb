@@ -646,7 +646,7 @@ Public Class boGrid
         If wrk.IsBusy Then
             Return
         End If
-        wrk.RunWorkerAsync()
+        wrk.RunWorkerAsync(txtCriteria.Text)
 
     End Sub
     Private Sub wrk_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
@@ -656,9 +656,10 @@ Public Class boGrid
         For Each key As String In _additionalArgs.Keys
             values(key) = _additionalArgs(key)
         Next
-        If _settings.ShowServerCriteria AndAlso Not String.IsNullOrEmpty(txtCriteria.Text) Then
-            values("pattern") = txtCriteria.Text
-            _lastPattern = txtCriteria.Text
+        Dim criteria As String = CStr(e.Argument)
+        If _settings.ShowServerCriteria AndAlso Not String.IsNullOrEmpty(criteria) Then
+            values("pattern") = criteria
+            _lastPattern = criteria.Trim.ToLowerInvariant
         End If
         Dim ds1 As DataSet = Root.DataService2.GetData(_settings.Storage, _settings.SelectCommand, values)
         Dim dt As DataTable = ds1.Tables(0)
@@ -733,7 +734,7 @@ Public Class boGrid
             For Each gCol As GridColumn In GridView1.Columns
                 If CheckForLookupColumn(gCol, dt) Then Continue For
                 If CheckForLinkColumn(gCol, dt) Then Continue For
-                If String.IsNullOrEmpty(gCol.FieldName) Then
+                If Not String.IsNullOrEmpty(gCol.FieldName) Then
                     If gCol.ColumnEdit Is Nothing Then
                         If gCol.ColumnType.Equals(GetType(String)) Then
                             Dim editBtn As New RepositoryItemButtonEdit()
@@ -749,7 +750,6 @@ Public Class boGrid
                             gCol.ColumnEdit = ControlsUtil.CreateRolesEditor()
                         End If
                     End If
-                    Continue For
                 End If
 
                 ' Per-panel field settings can replace the editor and cap the column width.
@@ -866,6 +866,7 @@ Public Class boGrid
             If delete Then
                 Return UpdateRowResult.Deleted
             Else
+                row.AcceptChanges()
                 Return UpdateRowResult.Updated
             End If
         End If
@@ -991,6 +992,7 @@ Public Class boGrid
         ' once rows arrive.
         If Not String.IsNullOrEmpty(txtCriteria.Text) Then newPattern = txtCriteria.Text.Trim.ToLowerInvariant
         If newPattern <> _lastPattern Then
+            If wrk IsNot Nothing AndAlso wrk.IsBusy Then Return
             _moveFocusToGrid = True
             FillGridAsync()
             _lastPattern = newPattern
