@@ -107,9 +107,9 @@ Public Class boGridSettings
         Dim sname As String = name
         If Not sname.Contains(".") Then sname = "boGrid." + name
 
-        ' Unlike Load, this runs without an emptiness check and leaves DeleteWarningKind as
-        ' Nothing when the JSON omits it.
-        JsonConvert.PopulateObject(Root.Settings.GetSetting(sname), Me)
+        ' Unlike Load, this leaves DeleteWarningKind as Nothing when the JSON omits it.
+        Dim cs As String = Root.Settings.GetSetting(sname)
+        If Not String.IsNullOrEmpty(cs) Then JsonConvert.PopulateObject(cs, Me)
         If String.IsNullOrEmpty(Me.SelectCommand) Then Me.SelectCommand = "bo_" + Me.EntityName + "_GetList"
         If Me.Actions Is Nothing Then Me.Actions = New String() {}
 
