@@ -44,6 +44,7 @@ Partial Public Class ctlGenericGrid
 
     Private _commandName As String
     Private _params() As Object
+    Private _currentWorker As BackgroundWorker
 
     Public Sub Populate(ByVal commandName As String, ByVal params() As Object)
         _commandName = commandName
@@ -70,6 +71,7 @@ Partial Public Class ctlGenericGrid
 
         Dim wrk As BackgroundWorker = New BackgroundWorker()
         wrk.WorkerSupportsCancellation = True
+        _currentWorker = wrk
         _commandName = commandName
         _params = params
 
@@ -91,12 +93,16 @@ Partial Public Class ctlGenericGrid
 
     ''' <summary>
     ''' When started from the UI thread, this runs on that thread, so the grid and panel can be
-    ''' updated here. Handlers are detached and the worker disposed on both paths.
+    ''' updated here. Handlers are detached and the worker disposed on every path.
     ''' </summary>
     Private Sub wrk_GetDataCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         Dim wrk As BackgroundWorker = sender
         RemoveHandler wrk.DoWork, AddressOf wrk_GetData
         RemoveHandler wrk.RunWorkerCompleted, AddressOf wrk_GetDataCompleted
+        If wrk IsNot _currentWorker Then
+            wrk.Dispose()
+            Return
+        End If
         If e.Error IsNot Nothing Then
             Utility.ShowError(e.Error.Message)
             Me.grd.DataSource = Nothing
