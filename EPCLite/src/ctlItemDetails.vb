@@ -103,6 +103,7 @@ Public Class ctlItemDetails
                 Utility.SetupHighContrast(panel.Panel.Control)
                 ' Set again because a reused panel may still hold the previous item's code.
                 panel.Panel.ItemCode = _itemCode
+                panel.Panel.TcdMode = _tcdMode
                 panel.Panel.Populate()
             End If
         End If
