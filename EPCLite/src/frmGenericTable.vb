@@ -15,6 +15,7 @@ Public Class frmGenericTable
     Private _param As String
     Private _params() As Object
     Private _mode As String
+    Private _strikeFont As Font
 
     Protected Overrides Sub OnLoad(e As EventArgs)
         MyBase.OnLoad(e)
@@ -25,6 +26,10 @@ Public Class frmGenericTable
 
     Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
         MyBase.OnHandleDestroyed(e)
+        If _strikeFont IsNot Nothing Then
+            _strikeFont.Dispose()
+            _strikeFont = Nothing
+        End If
     End Sub
 
     ''' <summary>
@@ -189,7 +194,10 @@ Public Class frmGenericTable
         ' IsBanned must hold a Boolean; a DBNull value makes the cast throw.
         If i IsNot Nothing AndAlso CType(i("IsBanned"), Boolean) Then
             e.Appearance.ForeColor = Color.DarkGray
-            e.Appearance.Font = New Font(e.Appearance.Font, FontStyle.Strikeout)
+            If _strikeFont Is Nothing Then
+                _strikeFont = New Font(e.Appearance.Font, FontStyle.Strikeout)
+            End If
+            e.Appearance.Font = _strikeFont
         End If
     End Sub
 
