@@ -82,6 +82,7 @@ Public Class pnlAdminCars_ActivePricelists
             dr("IsActive") = newIsActive
             dr.AcceptChanges()
         Catch ex As Exception
+            Utility.ShowError(ex.Message)
         End Try
 
     End Sub
