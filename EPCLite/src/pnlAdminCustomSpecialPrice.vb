@@ -196,8 +196,12 @@ Public Class pnlAdminCustomSpecialPrice
         If dr Is Nothing Then Exit Sub
         ' Delete marks the row Deleted, which makes SaveRow send "D" with key values from the
         ' Original version.
-        dr.Delete()
-        SaveRow(dr)
+        Try
+            dr.Delete()
+            SaveRow(dr)
+        Catch ex As System.Exception
+            Utility.ShowError(ex.Message)
+        End Try
     End Sub
 
     Private Sub SaveRow(ByVal row As DataRow)
