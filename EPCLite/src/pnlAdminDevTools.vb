@@ -42,6 +42,12 @@ Public Class pnlAdminDevTools
             ws.ClearCache(ImplSpec.Active)
         Catch ex As Exception
             ShowError(ex.Message)
+        Finally
+            Try
+                ws.Close()
+            Catch
+                ws.Abort()
+            End Try
         End Try
     End Sub
 
