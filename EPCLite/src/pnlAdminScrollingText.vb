@@ -33,11 +33,14 @@ Public Class pnlAdminScrollingText
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Dim stext As String = txtScrollingText.Text
         Try
-            SetScrollingText(stext)
+            If Not SetScrollingText(stext) Then
+                Utility.ShowError("The scrolling text could not be saved.")
+                Return
+            End If
         Catch ex As Exception
         End Try
-        ' Reloading makes the editor and preview show the stored text, so edits from a failed save
-        ' are replaced.
+        ' Reloading makes the editor and preview show the stored text after a successful save;
+        ' a failed save keeps the edits in the editor.
         RefreshDataInternal()
     End Sub
 
