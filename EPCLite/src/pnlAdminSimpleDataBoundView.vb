@@ -95,6 +95,8 @@ Public Class pnlAdminSimpleDataBoundView
                 If Not String.IsNullOrEmpty(res.Message) Then
                     ShowInfo(res.Message)
                 End If
+            ElseIf Not String.IsNullOrEmpty(res.Message) Then
+                ShowError(res.Message)
             Else
                 ShowError("Unknown error")
             End If
