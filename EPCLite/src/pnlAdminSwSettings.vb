@@ -160,16 +160,18 @@ Public Class pnlAdminSwSettings
 
         Dim tDeserialize As Type = ResolveType(sValueType)
         Dim obj = Newtonsoft.Json.JsonConvert.DeserializeObject(dr("Value").ToString, tDeserialize)
+        If obj Is Nothing AndAlso tDeserialize Is Nothing Then Return
         If obj Is Nothing Then obj = Activator.CreateInstance(tDeserialize)
-        Dim frm As New Form
-        Dim pgc As New PropertyGridControl
-        frm.Controls.Add(pgc)
-        pgc.Dock = DockStyle.Fill
-        pgc.Visible = True
-        pgc.SelectedObject = obj
-        frm.ShowDialog()
-        Dim sValue As String = Newtonsoft.Json.JsonConvert.SerializeObject(pgc.SelectedObject)
-        txtValue.Text = sValue
+        Using frm As New Form
+            Dim pgc As New PropertyGridControl
+            frm.Controls.Add(pgc)
+            pgc.Dock = DockStyle.Fill
+            pgc.Visible = True
+            pgc.SelectedObject = obj
+            frm.ShowDialog()
+            Dim sValue As String = Newtonsoft.Json.JsonConvert.SerializeObject(pgc.SelectedObject)
+            txtValue.Text = sValue
+        End Using
 
     End Sub
 
