@@ -86,7 +86,9 @@ Public Class pnlAdminTools
         Try
             ' Service errors are shown to the user and not rethrown.
             dse_client.ClearCache(ImplSpec.Active)
+            dse_client.Close()
         Catch ex As Exception
+            dse_client.Abort()
             Utility.ShowError(ex.Message)
         End Try
     End Sub
