@@ -113,15 +113,20 @@ Public Class pnlAdminTools2 : Implements IMainPanel
             Dim panel = pi.CreatePanelInstanse
             panel.PanelInfo = New PanelInfo With {.Name = panelName, .InitParam = pi.PanelInitParam}
 
-            ' The panel is cached before InitPanel runs, so if InitPanel throws, later calls show
-            ' the panel without initializing it again.
-            loadedPanels.Add(panelName, panel)
-
+            ' The panel is cached only after InitPanel succeeds, so if InitPanel throws, the next
+            ' call creates and initializes the panel again.
             SplitContainerControl1.Panel2.Controls.Add(panel.Control)
             panel.Control.Dock = DockStyle.Fill
             panel.Control.Visible = False
 
-            panel.InitPanel()
+            Try
+                panel.InitPanel()
+            Catch
+                SplitContainerControl1.Panel2.Controls.Remove(panel.Control)
+                Throw
+            End Try
+
+            loadedPanels.Add(panelName, panel)
         End If
 
         Try
