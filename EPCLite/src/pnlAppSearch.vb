@@ -185,6 +185,7 @@ Public Class pnlAppSearch
         End Try
 
         If dt Is Nothing Then
+            Utility.HideWaitForm()
             grdMatches.DataSource = Nothing
             _populatingGrid = False
             Exit Sub
