@@ -241,9 +241,9 @@ Public Class pnlCustomerBalanceSheet
 		grdDetail.DataSource = ds.Tables(0)
 		gvwDetail.BestFitColumns()
 
-		' The header comes from the clicked row unless the procedure returns a second table, whose
-		' first row is then used.
-		If ds.Tables.Count = 1 Then
+		' The header comes from the clicked row unless the procedure returns a second table with
+		' rows, whose first row is then used.
+		If ds.Tables.Count = 1 OrElse ds.Tables(1).Rows.Count = 0 Then
 			lblDocumentHeader.Text = Utility.FormatHtmlLabel(Root.Settings.GetSetting("HtmlFormat_DocumentHeader"), row)
 		Else
 			row = ds.Tables(1).Rows(0)
