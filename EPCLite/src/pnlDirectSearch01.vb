@@ -120,8 +120,13 @@ Public Class pnlDirectSearch01
             Me._firstLoad = False
         End If
         Me.tmr.Enabled = False
-        Me.FillList()
-        Me.FillGrid()
+        Try
+            Me.FillList()
+            Me.FillGrid()
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
         Me.tmr.Enabled = True
     End Sub
 
