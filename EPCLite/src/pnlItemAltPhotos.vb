@@ -138,7 +138,9 @@ Public Class pnlItemAltPhotos
                 Dim img As Image = PictureEdit1.Image
                 If Not img Is Nothing Then
                     ' Kein Bild-Id, hochladen und verknüpfen
-                    Dim data As Byte() = PicsController.ImageToBytes(PicsController.GetResizedImage(img, New Size(800, 600)))
+                    Dim resized As Image = PicsController.GetResizedImage(img, New Size(800, 600))
+                    Dim data As Byte() = PicsController.ImageToBytes(resized)
+                    If resized IsNot Nothing AndAlso resized IsNot img Then resized.Dispose()
                     Dim md5 As Guid = PicsController.GetMD5(data)
 
                     Try
