@@ -60,6 +60,7 @@ Public Class pnlItemEdit
             Utility.HideWaitForm()
             Utility.ShowInfo("Changes are saved.")
         Catch ex As Exception
+            Utility.HideWaitForm()
             Utility.ShowError(ex.Message)
         End Try
         ' Runs after both success and failure, refreshing the owner header either way; skipped
