@@ -37,6 +37,7 @@ Public Class pnlItemPhotoGallery : Inherits DevExpress.XtraEditors.XtraUserContr
                 Me.GalleryControl1.Gallery.Groups(0).Items.Clear()
                 _itemCode = value
                 _isPopulated = False
+                _currentWorker = Nothing
             End If
         End Set
     End Property
@@ -52,6 +53,7 @@ Public Class pnlItemPhotoGallery : Inherits DevExpress.XtraEditors.XtraUserContr
     End Property
 
     Private _isPopulated As Boolean = False
+    Private _currentWorker As BackgroundWorker = Nothing
     Public Sub Populate() Implements IItemDetailPanel.Populate
         If Not _isPopulated Then
             Me.GalleryControl1.Gallery.Groups(0).Items.Clear()
@@ -65,6 +67,7 @@ Public Class pnlItemPhotoGallery : Inherits DevExpress.XtraEditors.XtraUserContr
 
         Dim wrk As New BackgroundWorker()
         wrk.WorkerReportsProgress = True
+        _currentWorker = wrk
 
         AddHandler wrk.DoWork, AddressOf wrk_DoWork
         AddHandler wrk.ProgressChanged, AddressOf wrk_Progress
@@ -111,6 +114,7 @@ Public Class pnlItemPhotoGallery : Inherits DevExpress.XtraEditors.XtraUserContr
 
         ' ProgressChanged is raised on the thread that started the worker, so the gallery is only
         ' touched here, never from DoWork; UserState carries one photo's bytes.
+        If sender IsNot _currentWorker Then Return
         Dim data() As Byte = e.UserState
         Dim img As Image = Image.FromStream(New System.IO.MemoryStream(data))
         Dim itm As New GalleryItem
@@ -149,6 +153,11 @@ Public Class pnlItemPhotoGallery : Inherits DevExpress.XtraEditors.XtraUserContr
         Dim wrk As BackgroundWorker = DirectCast(sender, BackgroundWorker)
         ' A new worker is created for each load, so each one is disposed when it finishes.
         If wrk IsNot Nothing Then wrk.Dispose()
+        If wrk IsNot _currentWorker Then Return
+        If e.Error IsNot Nothing Then
+            GalleryControlClient1.Gallery.Groups(0).Caption = String.Format("{0} (download failed: {1})", ItemCode, e.Error.Message)
+            Return
+        End If
         GalleryControlClient1.Gallery.Groups(0).Caption = String.Format("{0}", ItemCode)
     End Sub
 
