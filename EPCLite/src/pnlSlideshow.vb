@@ -121,9 +121,12 @@ Public Class pnlSlideshow : Implements IMainPanel
 
         Using ms As New MemoryStream(data)
 
-          Dim i As Image = Image.FromStream(ms)
-          i.Tag = New ImageTag(row)
-          ImageSlider1.Images.Add(i)
+          Using src As Image = Image.FromStream(ms)
+            ' The copy does not depend on the stream, which is closed when this block ends.
+            Dim i As Image = New Bitmap(src)
+            i.Tag = New ImageTag(row)
+            ImageSlider1.Images.Add(i)
+          End Using
         End Using
       Catch ex As Exception
         'swallow the exception for now.. no need to crash the app because of a bad image
