@@ -118,7 +118,12 @@ Public Class pnlWebBrowser2
                     Return
                 End If
                 If RemoteFileExists(newUrl) Then
-                    _url = Root.DataService.AppSetting_Set(_urlKey, newUrl)
+                    If String.IsNullOrEmpty(_urlKey) Then
+                        _initParam = newUrl
+                        _url = newUrl
+                    Else
+                        _url = Root.DataService.AppSetting_Set(_urlKey, newUrl)
+                    End If
                     txtUrl.Text = _url
                     _isPageLoaded = False
                     LoadPage()
