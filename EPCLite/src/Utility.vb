@@ -89,7 +89,7 @@ Public Class Utility
             Dim translatedString = Root.Translator.TryGetString(langKey, langKey)
             ' The whole "lang:Key" token is replaced everywhere with its translation. When no
             ' translation exists, the key itself is used.
-            htmlFormat = Regex.Replace(htmlFormat, $"\b{sourceString}\b", translatedString)
+            htmlFormat = Regex.Replace(htmlFormat, $"\b{sourceString}\b", translatedString.Replace("$", "$$"))
         Next
         'Gestione Data
         For Each m As Match In RegField.Matches(htmlFormat)
