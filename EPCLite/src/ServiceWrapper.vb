@@ -1118,7 +1118,9 @@ Public Class ServiceWrapper
         ' Images over 100000 bytes are passed through GetResizedImage with 1200×900 before upload;
         ' smaller ones are sent unchanged.
         If imageBytes.Length > 100000 Then
-            sendBytes = PicsController.ImageToBytes(PicsController.GetResizedImage(Image.FromStream(New IO.MemoryStream(imageBytes)), New Size(1200, 900)))
+            Using img As Image = Image.FromStream(New IO.MemoryStream(imageBytes)), resized As Image = PicsController.GetResizedImage(img, New Size(1200, 900))
+                sendBytes = PicsController.ImageToBytes(resized)
+            End Using
         Else
             sendBytes = imageBytes
         End If
@@ -1142,7 +1144,9 @@ Public Class ServiceWrapper
 
         Dim sendBytes As Byte() = {}
         If imageBytes.Length > 100000 Then
-            sendBytes = PicsController.ImageToBytes(PicsController.GetResizedImage(Image.FromStream(New IO.MemoryStream(imageBytes)), New Size(1200, 900)))
+            Using img As Image = Image.FromStream(New IO.MemoryStream(imageBytes)), resized As Image = PicsController.GetResizedImage(img, New Size(1200, 900))
+                sendBytes = PicsController.ImageToBytes(resized)
+            End Using
         Else
             sendBytes = imageBytes
         End If
