@@ -58,7 +58,13 @@ Public Class pnlItemsFullTextSearch : Implements IMainPanel
 
         ' A blank pattern runs no query. The grid is cleared, and Nothing is passed to the helpers
         ' that follow.
-        Dim tbl = If(srch = "", Nothing, Root.DataService.GetItems_FullText(srch))
+        Dim tbl As DataTable
+        Try
+            tbl = If(srch = "", Nothing, Root.DataService.GetItems_FullText(srch))
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
 
         Utility.FormatHtmlDescription(tbl, "ItemsFullText_HtmlDescription")
 

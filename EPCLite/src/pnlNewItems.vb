@@ -50,7 +50,13 @@ Public Class pnlNewItems : Implements IMainPanel
 
     Private Sub FillGrid()
         Utility.ShowWaitForm("")
-        Dim tbl = Root.DataService.GetNewItems()
+        Dim tbl As DataTable
+        Try
+            tbl = Root.DataService.GetNewItems()
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
 
         Utility.FormatHtmlDescription(tbl, "NewItems_HtmlDescription")
 

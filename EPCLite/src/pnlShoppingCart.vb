@@ -72,7 +72,13 @@ Public Class pnlShoppingCart
     Private Sub FillGrid()
         Utility.ShowWaitForm(String.Empty)
 
-        Dim dt = Root.DataService.ShoppingCart_GetItems()
+        Dim dt As DataTable
+        Try
+            dt = Root.DataService.ShoppingCart_GetItems()
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
 
         Utility.FormatHtmlDescription(dt, "ShoppingCart_HtmlDescription")
         grd.DataSource = dt

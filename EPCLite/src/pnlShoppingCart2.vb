@@ -193,7 +193,13 @@ Public Class pnlShoppingCart2
 
     Private Sub FillGrid()
         Utility.ShowWaitForm("")
-        Dim dt As DataTable = Root.DataService.ShoppingCart_GetItems()
+        Dim dt As DataTable
+        Try
+            dt = Root.DataService.ShoppingCart_GetItems()
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
         Utility.FormatHtmlDescription(dt, "ShoppingCart_HtmlDescription")
         grd.DataSource = dt
         Root.Translator.TranslateGridControl(gvw)

@@ -120,7 +120,13 @@ Public Class pnlWebOrderHistory
 
         Dim customerFilter As String = txtCustomerFilter.Text.Trim
 
-        Dim dt As DataTable = Root.DataService.GetOrderHistory(Me.chkOnlyPendingOrders.Checked, dateFrom, dateTo, customerFilter)
+        Dim dt As DataTable
+        Try
+            dt = Root.DataService.GetOrderHistory(Me.chkOnlyPendingOrders.Checked, dateFrom, dateTo, customerFilter)
+        Catch
+            Utility.HideWaitForm()
+            Throw
+        End Try
         Me.grdMaster.DataSource = dt
         Utility.HideWaitForm()
     End Sub
