@@ -5,9 +5,10 @@ Public Class PicsController
 
     ''' <summary>
     ''' Both caches are shared by all grids, keyed by picture Guid. Release does not clear them.
+    ''' Thumbnails load on several threads at once, so the caches are concurrent.
     ''' </summary>
-    Shared errorImages As New Dictionary(Of Guid, Boolean)
-    Shared loadedThumbs As New Dictionary(Of Guid, Image)
+    Shared errorImages As New Collections.Concurrent.ConcurrentDictionary(Of Guid, Boolean)
+    Shared loadedThumbs As New Collections.Concurrent.ConcurrentDictionary(Of Guid, Image)
 
 
     Public Shared Sub RegisterGrid(ByVal grd As GridView)

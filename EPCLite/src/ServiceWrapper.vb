@@ -1059,7 +1059,7 @@ Public Class ServiceWrapper
         If IO.File.Exists(path) Then
             Return IO.File.ReadAllBytes(path)
         Else
-            Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid)
+            Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid, Me.RemoteStorage)
 
             Dim wc As New Net.WebClient
             Try
@@ -1096,7 +1096,7 @@ Public Class ServiceWrapper
         End If
 
 
-        Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid)
+        Dim url As String = String.Format(Root.Settings.GetSetting("ImageUrlFormat"), imageGuid, Me.RemoteStorage)
 
         Try
             Dim b() As Byte

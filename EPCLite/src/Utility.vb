@@ -508,7 +508,7 @@ Public Class Utility
         If row Is Nothing Then Exit Sub
 
         Dim picItemFld = GetPicGuidField(row.Table)
-        If row.IsNull(picItemFld) Then Exit Sub
+        If picItemFld = "" OrElse row.IsNull(picItemFld) Then Exit Sub
 
         ' The photo field must hold a Guid.
         Dim imageGuid As Guid = row(picItemFld)

@@ -193,8 +193,9 @@ Public Class pnlSearchGeneral
                 If TypeOf lcItem.Control Is LookUpEdit Then
                     Dim modCombo As LookUpEdit = TryCast(lcItem.Control, LookUpEdit)
                     ' Row 0 of each list is taken as the default entry, the same one the delete
-                    ' button and the grey styling use.
-                    modCombo.EditValue = CType(modCombo.Properties.DataSource, DataTable).Rows(0).Item(0)
+                    ' button and the grey styling use. A lookup not loaded yet is left as it is.
+                    Dim data As DataTable = CType(modCombo.Properties.DataSource, DataTable)
+                    If data IsNot Nothing AndAlso data.Rows.Count > 0 Then modCombo.EditValue = data.Rows(0).Item(0)
                 End If
             End If
         Next

@@ -102,13 +102,17 @@ Public Class pnlShoppingCart
             Dim newQty = CInt(e.Value)
             Dim ok = False
             Try
-                ' A result of -1 or less, or an exception, leaves ok False and the grid is not
-                ' reloaded.
+                ' A result of -1 or less, or an exception, leaves ok False.
                 ok = Root.DataService.ShoppingCart_SetItem(itemCode, newQty) > -1
             Catch ex As Exception
 
             End Try
-            If ok Then FillGrid()
+            If ok Then
+                FillGrid()
+            Else
+                ' A refused quantity reloads too, so the grid shows the one the cart holds.
+                FillGrid()
+            End If
         End If
     End Sub
 
@@ -224,6 +228,8 @@ Public Class pnlShoppingCart
         Next
 
         Dim args = String.Join("|", lstrows.ToArray)
+        ' A check still running merges its stock into the table bound when it completes.
+        If wrk.IsBusy Then Exit Sub
         wrk.RunWorkerAsync(args)
     End Sub
     Private Sub wrk_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)

@@ -236,7 +236,7 @@ Public Class pnlShoppingCart2
             For Each row As DataRow In dt.Rows
                 ' Worked example: 5 in the cart with 3 available gives DeliveryQty 3 and
                 ' BackOrderQty 2. With 2 in the cart, it gives 2 and 0.
-                Dim qty = GetSafeInt(row, "QtyInCart")
+                Dim qty = GetSafeInt(row, "Qty")
                 Dim avail = GetSafeInt(row, "AvailableQty")
                 If (qty <= avail) Then
                     row("DeliveryQty") = qty
@@ -268,7 +268,7 @@ Public Class pnlShoppingCart2
             ' set new qty
             Dim itemCode As String = gvw.GetDataRow(e.RowHandle)("ItemCode").ToString
             ' The spin editor allows only whole numbers from 0 upward. A failed or throwing server
-            ' call is not reported, and the grid keeps the edited value until the next reload.
+            ' call is not reported.
             Dim qty As Integer = CInt(e.Value)
             Dim success = False
             Try
@@ -277,6 +277,9 @@ Public Class pnlShoppingCart2
             End Try
             If success Then
                 ' A full reload recomputes stock and back-orders for the new quantity.
+                Me.FillGrid()
+            Else
+                ' A refused quantity reloads too, so the grid shows the one the cart holds.
                 Me.FillGrid()
             End If
         End If

@@ -154,7 +154,10 @@ Public Class pnlWebOrderHistory
             RealtimeInfoController.ShowRealtimeInfoAsync(dt)
             PicsController.FillGridImages(gvwDetail)
         Catch ex As Exception
+            ' The timer waits while the message is open, so failing ticks do not stack messages.
+            tmr.Enabled = False
             Utility.ShowError(ex.Message)
+            tmr.Enabled = True
         Finally
             Utility.HideWaitForm()
         End Try

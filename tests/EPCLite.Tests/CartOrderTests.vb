@@ -180,6 +180,10 @@ Public Class CartOrderTests
             gvw.FocusedRowHandle = 0
             del.PerformClick(del.Properties.Buttons(0))
             Assert.Equal(1, gvw.DataRowCount)
+            ' A refused quantity is not left in the grid: the cart reloads, and the server no
+            ' longer lists the item.
+            gvw.SetRowCellValue(0, "Qty", 5)
+            Assert.Equal(0, gvw.DataRowCount)
             Root.DataService.ShoppingCart_Clear()
         End Using
     End Sub
@@ -198,6 +202,9 @@ Public Class CartOrderTests
                 Root.DataService.ShoppingCart_SetItem("BP-1001", 3)
                 Dim cart = Panel(Of pnlShoppingCart)(main, "ShoppingCart")
                 Dim gvw As GridView = Member(cart, "gvw")
+                ' Reloads while the stock check still runs.
+                Click(cart, "btnRefresh")
+                Click(cart, "btnRefresh")
                 Dim table = DirectCast(Member(cart, "grd").DataSource, DataTable)
                 Pump(Function() table.Columns.Contains("BackOrderQty"))
                 Assert.Equal(4, table.Select("ItemCode='SP-4101'")(0)("BackOrderQty"))

@@ -160,6 +160,8 @@ Public Class CatalogueTests
         Dim pnl = Open(Of pnlSearchGeneral)("SearchGeneral")
         Dim lookups As Dictionary(Of String, LookUpEdit) = Member(pnl, "lookups")
         Dim gvw As GridView = Member(pnl, "gvwMatches")
+        ' Clearing before the lookups are loaded leaves them as they are.
+        Member(pnl, "btnClearFilters").PerformClick()
         Assert.True(Pump(Function() lookups("03").Properties.DataSource IsNot Nothing))
         ' Nothing chosen: the search leaves the grid empty.
         Member(pnl, "btnSearch").PerformClick()

@@ -282,6 +282,12 @@ Public Class ItemDetailTests
         Dim pasted = CType(FirstPhoto("SP-4102"), Guid)
         Assert.NotEqual(New Guid("c0ffee00-0000-4000-8000-000000000007"), pasted)
         Assert.NotNull(Root.DataService.GetImageBytes(pasted))
+        ' An image address that also names the storage ({1}) downloads it again.
+        Dim urlFormat = Root.Settings.GetSetting("ImageUrlFormat")
+        Root.Settings.SetValue("ImageUrlFormat", urlFormat & "?storage={1}")
+        IO.File.Delete(Root.DataService.GetImagePath(pasted))
+        Assert.NotNull(Root.DataService.GetImageBytes(pasted))
+        Root.Settings.SetValue("ImageUrlFormat", urlFormat)
 
         ' The photos dialog lists a file added, and the gallery reads it back.
         Dim file = Path.Combine(Path.GetTempPath(), "itemdetail-photo.png")
